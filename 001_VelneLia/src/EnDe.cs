@@ -1,0 +1,9 @@
+namespace VelneLia
+{
+	public class EnDe
+	{
+		public EnDe()
+		{
+		}
+	}
+}
