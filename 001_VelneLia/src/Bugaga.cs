@@ -87,7 +87,7 @@ namespace VelneLia
 			
 			if(ObjectIndex != -1)
 			{
-				return ObjectIndex;
+				return PDFFile.Objects[ObjectIndex].ObjectNumber;
 			}
 
 			int LatestObjectNumber = PDFFile.MaxObjectNumber + 1;

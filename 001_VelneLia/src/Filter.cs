@@ -69,6 +69,10 @@ namespace VelneLia
             }
             return new byte[0];
         }
+        public byte[] ASCIIHexEncode(byte[] Arr)
+        {
+            return System.Text.Encoding.ASCII.GetBytes(BitConverter.ToString(Arr).Replace("-", ""));
+        }
         public byte[] FlateDecode(byte[] Arr)
         {
             MemoryStream np=new MemoryStream(Arr);

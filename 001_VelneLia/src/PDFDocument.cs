@@ -429,7 +429,7 @@ namespace VelneLia
 			d = new Dictionary();
 			
 			s = "trailer\r\n";
-			d.Add("Size", Convert.ToString(Objects.Length + verificationInt), -1, 0);
+			d.Add("Size", Convert.ToString(Objects.Length), -1, 0);
 			d.Add("Prev", Convert.ToString(Trailer[0].startxref), -1, 0);
 			d.Add("Root", Convert.ToString(Trailer[0].Dictionary.ValueOf("Root", -1)), -1, 0);
 			d.Add("Info", Convert.ToString(Trailer[0].Dictionary.ValueOf("Info", -1)), -1, 0);

@@ -17,6 +17,7 @@ namespace VelneLia
 		{
 			ReplaceTextInStream_Count = 0;
 			this.ModifiedPages = new int[0];
+			MyTextMisc = new TextMethods();
 			Document = new PDFDocument(FileName_);
 		}
 		
@@ -137,7 +138,7 @@ namespace VelneLia
 				if ((_FindWhere_Index + Index) < FindWhereState.SymbolIndexes.Length) {
 					_pos = (_FindWhere[_FindWhere_Index - 1] + 1);
 				} else {
-					_pos = _old_len - 1;
+					_pos = (_FindWhere[_FindWhere_Index - 1] + 1);
 				}
 				int _data_length = _old_len - _pos;
 				byte[] _data = new byte[_data_length];
@@ -316,10 +317,10 @@ namespace VelneLia
 				if (_pageobj == "") {
 					return false;
 				}
-				if (!BugagaUtil.DoBugagaFont(_pageobj, this.Document, _TextObj)) {
+				if (!BugagaUtil.DoBugagaText(_pageobj, this.Document, _ResObj)) {
 					return false;
 				}
-				if (!BugagaUtil.DoBugagaText(_pageobj, this.Document, _ResObj)) {
+				if (!BugagaUtil.DoBugagaFont(_pageobj, this.Document, _TextObj)) {
 					return false;
 				}
 			}
