@@ -202,7 +202,7 @@ Public Class TextReplacer
             ' file, so "C:\Docs\a.pdf" gives "C:\Docs\Changed\". Mid up to the InStrRev position
             ' keeps the trailing backslash.
             If Me.DestinationFolder = Nothing Then
-                DirPosition = InStrRev(OpenFileDialog1.FileNames(0).ToString, "\", -1)
+                DirPosition = InStrRev(OpenFileDialog1.FileNames(0).ToString, IO.Path.DirectorySeparatorChar, -1)
                 If DirPosition < 1 Then
                     Me.DestinationFolder = Nothing
                 End If
@@ -558,18 +558,18 @@ Public Class TextReplacer
     End Sub
 
     ''' <summary>
-    ''' Appends the part after the last backslash to DestinationFolder: "C:\...\docs\a.pdf" gives
-    ''' DestinationFolder &amp; "a.pdf". InStrRev is 1-based, so Substring(DirPosition) starts just
-    ''' past the backslash.
+    ''' Joins DestinationFolder, with or without a closing separator, and the part after the last
+    ''' separator: "C:\...\docs\a.pdf" gives DestinationFolder\a.pdf. InStrRev is 1-based, so
+    ''' Substring(DirPosition) starts just past the separator.
     ''' </summary>
     Private Function GetNewFileName(ByVal filename As String) As String
         Dim DirPosition As Integer
-        DirPosition = InStrRev(filename, "\")
+        DirPosition = InStrRev(filename, IO.Path.DirectorySeparatorChar)
         If DirPosition < 1 Then
-            Return (Me.DestinationFolder & filename)
+            Return IO.Path.Combine(Me.DestinationFolder, filename)
         End If
 
-        Return (Me.DestinationFolder & filename.Substring(DirPosition, filename.Length - DirPosition))
+        Return IO.Path.Combine(Me.DestinationFolder, filename.Substring(DirPosition, filename.Length - DirPosition))
     End Function
 
     Public Sub HandleProgress(ByVal Status As Integer)
@@ -861,21 +861,21 @@ Public Class TextReplacer
 
         MaxColumnWidth = Me.ListView1.Columns(0).Width
 
-        MyArray = vlu.Split(Convert.ToChar("\"))
+        MyArray = vlu.Split(IO.Path.DirectorySeparatorChar)
 
-        FirstPart = MyArray(0) & "\"
+        FirstPart = MyArray(0) & IO.Path.DirectorySeparatorChar
         For xxx = 1 To MyArray.Length - 2
             TestStr = FirstPart
             For yyy = xxx To MyArray.Length - 1
                 TestStr = TestStr & MyArray(yyy)
-                If yyy <> MyArray.Length - 1 Then TestStr = TestStr & "\"
+                If yyy <> MyArray.Length - 1 Then TestStr = TestStr & IO.Path.DirectorySeparatorChar
             Next yyy
             ' Measured in the list's own font and compared strictly below the column width.
             CurrentWidth = GetStringWidth(TestStr, Me.ListView1.Font)
             If CurrentWidth < MaxColumnWidth Then
                 Return TestStr
             End If
-            FirstPart = FirstPart & "...\"
+            FirstPart = FirstPart & "..." & IO.Path.DirectorySeparatorChar
         Next xxx
 
         FirstPart = FirstPart & MyArray(MyArray.Length - 1)
@@ -1053,7 +1053,7 @@ Public Class TextReplacer
 
         If Me.DestinationFolder = Nothing Then
             Dim DirPosition As Integer
-            DirPosition = InStrRev(FilePath, "\", -1)
+            DirPosition = InStrRev(FilePath, IO.Path.DirectorySeparatorChar, -1)
             If DirPosition < 1 Then
                 Me.DestinationFolder = Nothing
             End If
