@@ -142,10 +142,14 @@ namespace VelneLia
 		{
 			int[] ObjectIndex = MyTextMisc.ParseObjectIndex(ObjectIdentifier);
 
-			if(this.GetObjectIndex(ObjectIndex[0], ObjectIndex[1]) == -1)
+			int Index = this.GetObjectIndex(ObjectIndex[0], ObjectIndex[1]);
+			if(Index == -1)
 			{
 				return new byte[0];
 			}
+
+			if(!Objects[Index].isOriginal)
+				return Objects[Index].DecompressedStream;
 
 			byte[] RawStream = GetPureStream(ObjectIdentifier);
 			string Filter = ValueOfRecursive(ObjectIdentifier, "Filter");

@@ -120,7 +120,7 @@ namespace VelneLia.Tests
 			using(PDFManipulations m = Open(PdfMaker.Save(PdfMaker.Pages("BT (Line one) Tj T* (Line two) Tj ET"))))
 			{
 				Assert.Equal(1, m.ReplaceText(new[] { "one\r\nLine" }, new[] { "1 L\r\n" }, true, 0, new int[0], true));
-				Assert.Equal("BT (Line 1 L) Tj T* (     two) Tj ET", Latin.GetString(m.Document.Objects[m.Document.GetObjectIndex("5 0 R")].DecompressedStream));
+				Assert.Equal("BT (Line 1 L) Tj T* (     two) Tj ET", Text(m.Document, "5 0 R"));
 			}
 		}
 
