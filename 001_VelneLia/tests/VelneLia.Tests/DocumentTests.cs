@@ -143,6 +143,7 @@ namespace VelneLia.Tests
 			{
 				PDFDocument d = m.Document;
 				Assert.Equal("BT (Third) Tj ET", Text(d, "5 0 R"));
+				Assert.Equal("11", d.Trailer[0].Dictionary.ValueOf("Size", -1));
 				Assert.Equal("[5 0 R 8 0 R]", d.Objects[d.GetObjectIndex("4 0 R")].DictionaryValue.ValueOf("Contents", -1));
 				Assert.Equal("7 0 R", d.Objects[d.GetObjectIndex("6 0 R")].DictionaryValue.ValueOf("Contents", -1));
 				Assert.Contains("(WelveFen.example) Tj", Text(d, "8 0 R"));
