@@ -659,9 +659,9 @@ Public Class TextReplacer
             Start = ListView2.TopItem.Bounds.Top
             CellCount = 0
             ClickedCell = -1
-            ' Row height is taken as ListView1's font size + 6. At 8.25 pt that gives 14.25, so a
-            ' click 30 px below Start falls in row Int(30 / 14.25) = 2.
-            Row = ListView1.Font.Size + 6
+            ' Row height is the top row's own height. At 16 px a click 30 px below Start falls in
+            ' row Int(30 / 16) = 1.
+            Row = ListView2.TopItem.Bounds.Height
 
             ' Finds the clicked column by adding up column widths until they pass e.X. If the
             ' click lies right of the last column, i ends at Columns.Count and the sub exits.
@@ -765,6 +765,8 @@ Public Class TextReplacer
     End Sub
 
     Private Sub MyEdit_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyEdit.LostFocus
+        ' A hidden box has nothing left to write (Mono raises LostFocus again on later focus moves).
+        If Not Me.MyEdit.Visible Then Exit Sub
         Me.ListView2.Items(Me.Cur_Item).SubItems(Me.Cur_SubItem).Text = Me.MyEdit.Text
         Me.AddItemIfNeeded()
         Me.MyEdit.Visible = False
@@ -1284,10 +1286,10 @@ Public Class TextReplacer
         Dim ReplyFromBox As String
         Dim MyArray() As String
 
-        ' Line feeds are removed and the text is split on carriage returns, so each CRLF-ended
+        ' Each CRLF, LF or CR ends a line, turned into a carriage return to split on, so each
         ' line becomes one entry. Entries fill only the Find column, the first line replaces the
         ' placeholder row, and at most 1000 lines are taken.
-        ReplyFromBox = Replace(My.Computer.Clipboard.GetText, vbLf, Nothing)
+        ReplyFromBox = Replace(Replace(My.Computer.Clipboard.GetText, vbCrLf, vbCr), vbLf, vbCr)
         If ReplyFromBox = Nothing Then Exit Sub
 
         MyArray = ReplyFromBox.Split(Convert.ToChar(13))

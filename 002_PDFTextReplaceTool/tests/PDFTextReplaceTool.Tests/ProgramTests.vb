@@ -137,7 +137,7 @@ Public Class ProgramTests
     <Fact>
     Public Sub PastedLinesBecomeFindEntries()
         Using Form As TextReplacer = LoadedForm()
-            Clipboard.SetText("first" & vbCrLf & "sec" & vbTab & "ond")
+            Clipboard.SetText("first" & vbLf & "sec" & vbTab & "ond")
             Invoke(Form, "DoPasteFromClipBoard")
             Assert.Equal(3, Form.ListView2.Items.Count)
             Assert.Equal("first", Form.ListView2.Items(0).Text)
