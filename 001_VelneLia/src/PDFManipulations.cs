@@ -134,12 +134,7 @@ namespace VelneLia
 				int _dif = _ReplaceWith_Text_Length - _FindWhere_Index;
 				int _old_len = FindWhereState.Original_Text.Length;
 				Array.Resize<byte>(ref FindWhereState.Original_Text, _old_len + _dif);
-				int _pos;
-				if ((_FindWhere_Index + Index) < FindWhereState.SymbolIndexes.Length) {
-					_pos = (_FindWhere[_FindWhere_Index - 1] + 1);
-				} else {
-					_pos = (_FindWhere[_FindWhere_Index - 1] + 1);
-				}
+				int _pos = (_FindWhere[_FindWhere_Index - 1] + 1);
 				int _data_length = _old_len - _pos;
 				byte[] _data = new byte[_data_length];
 				Array.ConstrainedCopy(FindWhereState.Original_Text, _pos, _data, 0, _data_length);

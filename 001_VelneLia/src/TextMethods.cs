@@ -44,15 +44,18 @@ namespace VelneLia
 			return true;
 		}
 
+		private static bool isAt(byte[] arr, byte[] b, int i)
+		{
+			int j = 0;
+			while(j < b.Length && arr[i + j] == b[j]) j++;
+			return j == b.Length;
+		}
+
 		public int FindString(byte[] arr, string TextString)
 		{
 			byte[] b = Encoding.ASCII.GetBytes(TextString);
 			for(int i = 0; i + b.Length <= arr.Length; i++)
-			{
-				int j = 0;
-				while(j < b.Length && arr[i + j] == b[j]) j++;
-				if(j == b.Length) return i;
-			}
+				if(isAt(arr, b, i)) return i;
 			return -1;
 		}
 
@@ -63,11 +66,7 @@ namespace VelneLia
 			DataStream.Read(arr, 0, arr.Length);
 			byte[] b = Encoding.ASCII.GetBytes(TextString);
 			for(int i = arr.Length - b.Length; i >= 0; i--)
-			{
-				int j = 0;
-				while(j < b.Length && arr[i + j] == b[j]) j++;
-				if(j == b.Length) return i;
-			}
+				if(isAt(arr, b, i)) return i;
 			return -1;
 		}
 

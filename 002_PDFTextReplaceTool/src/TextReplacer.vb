@@ -200,7 +200,7 @@ Public Class TextReplacer
 
             ' Set only when no destination exists yet: a "Changed" folder beside the first picked
             ' file, so "C:\Docs\a.pdf" gives "C:\Docs\Changed\". Mid up to the InStrRev position
-            ' keeps the trailing backslash.
+            ' keeps the trailing separator.
             If Me.DestinationFolder = Nothing Then
                 DirPosition = InStrRev(OpenFileDialog1.FileNames(0).ToString, IO.Path.DirectorySeparatorChar, -1)
                 If DirPosition < 1 Then
