@@ -155,6 +155,35 @@ namespace VelneLia.Tests
 		}
 
 		[Fact]
+		public void WatermarkFontGoesIntoAFontDictionaryGivenByReference()
+		{
+			string input = PdfMaker.Save(PdfMaker.Build(new string[] {
+				"<< /Type /Catalog /Pages 2 0 R >>",
+				"<< /Type /Pages /Kids [3 0 R] /Count 1 >>",
+				"<< /Type /Page /Parent 2 0 R /Resources << /Font 4 0 R >> /Contents 6 0 R >>",
+				"<< /R7 5 0 R >>",
+				"<< /Type /Font /Subtype /Type1 /BaseFont /Helvetica >>",
+				PdfMaker.Stream("BT /R7 12 Tf (Old) Tj ET") }));
+			string output = Path.Combine(Path.GetDirectoryName(input), "out.pdf");
+			using(PDFManipulations m = Open(input))
+			{
+				m.ReplaceText(new[] { "Old" }, new[] { "New" }, false, 0, new int[0], true);
+				Assert.True(m.ApplyBugagaForPages());
+				Assert.True(m.ApplyChanges(output));
+			}
+			using(PDFManipulations m = Open(output))
+			{
+				PDFDocument d = m.Document;
+				Dictionary page = d.Objects[d.GetObjectIndex("3 0 R")].DictionaryValue;
+				Assert.Equal("4 0 R", page.ValueOf("Font", page.IndexOf("Resources")));
+				Assert.Equal("<< /R7 5 0 R /PDFMAGUS001 9 0 R >>", d.Objects[d.GetObjectIndex("4 0 R")].DictionaryValue.To_String());
+				m.ReplaceText(new[] { "New" }, new[] { "Two" }, false, 0, new int[0], true);
+				Assert.True(m.ApplyBugagaForPages());
+				Assert.NotEqual(-1, d.Objects[d.GetObjectIndex("4 0 R")].StartLocation);
+			}
+		}
+
+		[Fact]
 		public void ApplyChangesToTheSameFileUpdatesItInPlace()
 		{
 			string input = PdfMaker.Save(PdfMaker.Pages("BT (Before) Tj ET"));
