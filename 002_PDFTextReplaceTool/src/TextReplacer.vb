@@ -678,13 +678,13 @@ Public Class TextReplacer
             If i = ListView2.Columns.Count Then Exit Sub
             ClickedRow = Int((e.Y - Start) / Row)
 
-            If ClickedRow >= ListView2.Items.Count Or ClickedRow = -1 Then Exit Sub
+            If ClickedRow + ListView2.TopItem.Index >= ListView2.Items.Count Or ClickedRow = -1 Then Exit Sub
 
             TargetEditTop = ClickedRow * Row
 
 
             Me.Cur_Item = -1
-            Me.Cur_Item = ClickedRow
+            Me.Cur_Item = ClickedRow + ListView2.TopItem.Index
             Me.Cur_SubItem = i
             ' Editing the placeholder sets isNew, so AddItemIfNeeded can append a fresh
             ' placeholder once the row gets real text.

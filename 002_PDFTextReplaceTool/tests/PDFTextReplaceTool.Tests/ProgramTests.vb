@@ -145,4 +145,26 @@ Public Class ProgramTests
             Assert.Equal("[ Empty ]", Form.ListView2.Items(2).Text)
         End Using
     End Sub
+    <Fact>
+    Public Sub AClickOnAScrolledListEditsTheRowUnderTheMouse()
+        Using Form As TextReplacer = LoadedForm()
+            Dim Handle As IntPtr = Form.ListView2.Handle
+            Form.TabControl1.SelectedIndex = 1
+            Clipboard.SetText(String.Join(vbLf, Enumerable.Range(1, 20).Select(Function(n) "line" & n.ToString("00"))))
+            Invoke(Form, "DoPasteFromClipBoard")
+            Form.ListView2.EnsureVisible(20)
+            Application.DoEvents()
+            Dim Top As ListViewItem = Form.ListView2.TopItem
+            Assert.True(Top.Index > 0)
+            Dim Target As ListViewItem = Form.ListView2.Items(20)
+            Target.Selected = True
+            Invoke(Form, "ListView2_MouseUp", Form.ListView2, New MouseEventArgs(MouseButtons.Left, 1, 5, Target.Bounds.Top + 2, 0))
+            Assert.Equal("[ Empty ]", Form.MyEdit.Text)
+            Form.MyEdit.Text = "NEW"
+            Invoke(Form, "MyEdit_KeyUp", Form.MyEdit, New KeyEventArgs(Keys.Enter))
+            Assert.Equal("NEW", Form.ListView2.Items(20).Text)
+            Assert.Equal("line" & (Top.Index + 1).ToString("00"), Form.ListView2.Items(Top.Index).Text)
+            Assert.Equal("[ Empty ]", Form.ListView2.Items(21).Text)
+        End Using
+    End Sub
 End Class
