@@ -124,16 +124,16 @@ namespace VelneLia
 			if(ResourceIndex == -1) return false;
 			int FontIndex = PDFFile.Objects[ResourceIndex].DictionaryValue.IndexOf("Font");
 			if(FontIndex == -1) return false;
+			int Level = PDFFile.Objects[ResourceIndex].DictionaryValue.Parent(FontIndex);
+			int Parent = PDFFile.Objects[ResourceIndex].DictionaryValue.Level(FontIndex);
 			//A Font entry that refers to a font dictionary: add to that dictionary, which holds fonts only, so no PDFMagusInfo there
 			string FontDictionary = PDFFile.Objects[ResourceIndex].DictionaryValue.Value(FontIndex);
 			if(this.MyTextMisc.isObjectIdentifier(FontDictionary))
 			{
 				ResourceIndex = PDFFile.GetObjectIndex(FontDictionary);
 				if(ResourceIndex == -1) return false;
-				FontIndex = -1;
+				FontIndex = Level = Parent = -1;
 			}
-			int Level = FontIndex == -1 ? -1 : PDFFile.Objects[ResourceIndex].DictionaryValue.Parent(FontIndex);
-			int Parent = FontIndex == -1 ? -1 : PDFFile.Objects[ResourceIndex].DictionaryValue.Level(FontIndex);
 
 			if(PDFFile.Objects[ResourceIndex].DictionaryValue.IndexOf("PDFMAGUS001", Level) == -1)
 			{
