@@ -50,6 +50,10 @@ namespace VelneLia
         public byte[] ASCIIHexDecode(byte[] Arr)
         {
             int Counter = 0;
+            // White space is skipped, '>' ends the data and a last odd digit is taken as if 0 followed.
+            string hex = System.Text.Encoding.ASCII.GetString(Arr).Split('>')[0];
+            hex = System.Text.RegularExpressions.Regex.Replace(hex, @"[\0\t\n\f\r ]", "");
+            Arr = System.Text.Encoding.ASCII.GetBytes(hex.Length % 2 == 1 ? hex + "0" : hex);
 
             int sz = Arr.Length;
             if ((sz % 2 == 0) & (sz>0))

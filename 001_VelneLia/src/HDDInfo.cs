@@ -87,6 +87,7 @@ namespace VelneLia
 		public void GetHDDInfo()
 		{
 			this.hdCollection = new ArrayList();
+			ArrayList deviceIDs = new ArrayList();
 			int index;
 			HardDrive hd;
 
@@ -99,14 +100,17 @@ namespace VelneLia
 				hd.Model = drive["Model"].ToString();
 				hd.Type = drive["InterfaceType"].ToString();
 				this.hdCollection.Add(hd);
+				deviceIDs.Add(drive["DeviceID"].ToString());
 			}
 			
 			ManagementObjectSearcher serialQry = 
 				new ManagementObjectSearcher("SELECT * FROM Win32_PhysicalMedia");
 
-			index = 0;
+			// Each medium belongs to the drive whose DeviceID is its Tag.
 			foreach(ManagementObject drive in serialQry.Get())
 			{
+				index = deviceIDs.IndexOf(drive["Tag"].ToString());
+				if(index == -1) continue;
 				hd = (HardDrive)this.hdCollection[index];
 
 				if(drive["SerialNumber"] == null)
@@ -117,8 +121,6 @@ namespace VelneLia
 				{
 					hd.SerialNo = drive["SerialNumber"].ToString();
 				}
-
-				index++;
 			}
 		}
 	}

@@ -198,6 +198,7 @@ namespace VelneLia
 					PointsTo = this.Objects[TempObjectIndex].DictionaryValue.ValueOf(Options[i], Level);
 					if(!MyTextMisc.isObjectIdentifier(PointsTo)) return -1;
 					TempObjectIndex = GetObjectIndex(PointsTo);
+					if(TempObjectIndex == -1) return -1;
 
 				}
 				else
@@ -278,6 +279,7 @@ namespace VelneLia
 			{				
 				
 				Index = GetObjectIndex(RETVAL);
+				if(Index == -1) return "";
 				return Objects[Index].Value;
 			}
 
@@ -342,7 +344,8 @@ namespace VelneLia
 
 					PointsTo = this.Objects[ObjectIndex].DictionaryValue.ValueOf(Options[i], Level);
 					if(!MyTextMisc.isObjectIdentifier(PointsTo)) return "";
-					GetObjectIndex(PointsTo); 
+					ObjectIndex = GetObjectIndex(PointsTo);
+					if(ObjectIndex == -1) return "";
 
 				}
 				else
@@ -388,7 +391,7 @@ namespace VelneLia
 					{
                         //Compress first
                         byte[] B = O.DecompressedStream;
-                        string filter = O.DictionaryValue.ValueOf("Filter", -1);
+                        string filter = ValueOfRecursive(O.ObjectIdentifier(), "Filter");
                         byte[] C;
 
                         if (filter == "")

@@ -63,7 +63,6 @@ namespace VelneLia {
                     DataStream.Read(buffer, 0, whiteSpace[0] - index);
                     parsedObject = Convert.ToInt32(Encoding.ASCII.GetString(buffer, 0, whiteSpace[0] - index));
                     if (parsedObject == object_number) {
-                        this.ObjectNumber = parsedObject;
                         // Skip the single separator byte after the object number.
                         index = whiteSpace[0] + 1;
                         whiteSpace = this.MyTextMisc.FindWhiteSpace(DataStream, index);
@@ -76,6 +75,7 @@ namespace VelneLia {
                                 DataStream.Read(generationBuffer, 0, whiteSpace[0] - index);
                                 parsedGeneration = Convert.ToInt32(Encoding.ASCII.GetString(generationBuffer, 0, whiteSpace[0] - index));
                                 if (parsedGeneration == generation_number) {
+                                    this.ObjectNumber = parsedObject;
                                     this.GenerationNumber = parsedGeneration;
                                     index = whiteSpace[0] + 1;
                                     // If "obj" is missing, ObjectNumber may already hold the
@@ -234,7 +234,7 @@ namespace VelneLia {
                 buffer = new byte[length];
                 DataStream.Position = (long) Index;
                 DataStream.Read(buffer, 0, length);
-                this.Value = "[" + Encoding.ASCII.GetString(buffer, 0, length) + "]";
+                this.Value = Encoding.ASCII.GetString(buffer, 0, length);
                 return length;
             }
             this.Value = "";

@@ -54,6 +54,7 @@ namespace VelneLia
 				_data[1] = "";
 				_datapos = 0;
 				_sawquote = false;
+				_sawdash = false;
 				for (i = 0; i < _line.Length; i++) {
 					if ((_line[i] == Convert.ToChar(34)) && (!_sawdash)) {
 						if (_sawquote) {

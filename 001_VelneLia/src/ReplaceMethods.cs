@@ -661,15 +661,16 @@ namespace VelneLia
 
                         // Operand and operator tracking only sees bytes that reach this copy step,
                         // meaning bytes outside runs and the brackets themselves. Run contents are
-                        // skipped by the continue above. Only digits and '.' build a number, so
-                        // any other byte ends it.
+                        // skipped by the continue above. Only digits, '.' and a leading '-' before a
+                        // digit or '.' build a number, so any other byte ends it.
                         if (isdigit(Value[i]) != 0) CurrentNumer += (char) Value[i];
                         else if (Value[i] == 46) CurrentNumer += (char) 46;// '.'
+                        else if (Value[i] == 45 && CurrentNumer == string.Empty && i + 1 < l0 && (isdigit(Value[i + 1]) != 0 || Value[i + 1] == 46)) CurrentNumer += (char) 45;// '-'
                         else
                         {
                             if (CurrentNumer != string.Empty)
                             {
-                                DC.SetValue(Convert.ToSingle(CurrentNumer), DC_Index);
+                                DC.SetValue(Convert.ToSingle(CurrentNumer, System.Globalization.CultureInfo.InvariantCulture), DC_Index);
                                 DC_Index++;
                                 CurrentNumer = string.Empty;
                             }

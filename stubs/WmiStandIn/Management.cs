@@ -72,7 +72,7 @@ namespace System.Management
 			}
 			else if(name == "win32_diskdrive" || name == "win32_physicalmedia")
 			{
-				// The same disks, in the same order, for both classes (HDDInfo pairs them by index).
+				// The same disks for both classes (HDDInfo pairs them by DeviceID and Tag).
 				foreach(string disk in Disks())
 				{
 					Dictionary<string, object> p = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
@@ -81,6 +81,7 @@ namespace System.Management
 					p["Model"] = FirstLine(dir + "device/model") ?? disk;
 					p["InterfaceType"] = driver != null ? driver.Substring(7) : disk;
 					p["SerialNumber"] = FirstLine(dir + "device/serial") ?? FirstLine(dir + "serial");
+					p["DeviceID"] = p["Tag"] = "/dev/" + disk;
 					list.Add(p);
 				}
 			}

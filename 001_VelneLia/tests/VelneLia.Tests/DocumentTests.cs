@@ -56,6 +56,12 @@ namespace VelneLia.Tests
 				Assert.True(d.isLoaded);
 				Assert.False(d.isParsed);
 			}
+			byte[] pdf = Latin.GetBytes(Latin.GetString(PdfMaker.Pages("BT (Text) Tj ET")).Replace("5 0 obj", "5 1 obj"));
+			using(PDFDocument d = new PDFDocument(PdfMaker.Save(pdf)))
+			{
+				d.Parse();
+				Assert.DoesNotContain(d.Objects, o => o.ObjectNumber == 5);
+			}
 			PDFDocument missing = new PDFDocument("/nonexistent/file.pdf");
 			Assert.False(missing.isLoaded);
 		}
@@ -66,15 +72,25 @@ namespace VelneLia.Tests
 			byte[] pdf = PdfMaker.Build(new string[] {
 				"<< /Type /Catalog /Pages 2 0 R >>",
 				"<< /Type /Pages /Kids [3 0 R] /Count 1 >>",
-				"<< /Type /Page /Parent 2 0 R /Contents 4 0 R >>",
+				"<< /Type /Page /Parent 2 0 R /Contents [4 0 R 7 0 R] >>",
 				"<< /Length 5 0 R /Filter /FlateDecode >>\nstream\n" + Latin.GetString(FlateContent) + "\nendstream",
-				FlateContent.Length.ToString() });
+				FlateContent.Length.ToString(),
+				"[/ASCIIHexDecode]",
+				PdfMaker.Stream("/Filter 6 0 R", Latin.GetBytes("42542028 48657820 54657874\n2920546A 204554>")) });
+			string output = Path.Combine(Path.GetDirectoryName(PdfMaker.Save(new byte[0])), "out.pdf");
 			using(PDFManipulations m = Open(PdfMaker.Save(pdf)))
 			{
 				Assert.Equal("BT /F1 12 Tf (Flate Text) Tj ET", Text(m.Document, "4 0 R"));
+				Assert.Equal("BT (Hex Text) Tj ET", Text(m.Document, "7 0 R"));
+				Assert.Equal("1", m.Document.GetDictionaryValue(m.Document.GetObjectIndex("1 0 R"), "Pages/Count"));
 				Assert.Equal(1, m.ReplaceText(new[] { "Flate" }, new[] { "Plain" }, false, 0, new int[0], true));
-				string output = Path.Combine(Path.GetDirectoryName(m.Document.FileName), "out.pdf");
+				Assert.Equal(1, m.ReplaceText(new[] { "Hex" }, new[] { "Six" }, false, 0, new int[0], true));
 				Assert.True(m.ApplyChanges(output));
+			}
+			using(PDFDocument d = new PDFDocument(output))
+			{
+				d.Parse();
+				Assert.Equal("BT (Six Text) Tj ET", Text(d, "7 0 R"));
 			}
 		}
 

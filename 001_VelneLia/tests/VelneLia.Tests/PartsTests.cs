@@ -110,6 +110,7 @@ namespace VelneLia.Tests
 			Assert.Equal(data, f.FlateDecode(f.FlateEncode(data)));
 			Assert.Empty(f.FlateDecode(f.FlateEncode(new byte[0])));
 			Assert.Equal(new byte[] { 0x1F, 0xA0 }, f.ASCIIHexDecode(Latin.GetBytes("1fA0")));
+			Assert.Equal(new byte[] { 0x1F, 0xA0 }, f.ASCIIHexDecode(Latin.GetBytes("1f\nA>")));
 		}
 
 		[Fact]
@@ -143,6 +144,18 @@ namespace VelneLia.Tests
 			MemoryStream corner = new MemoryStream();
 			r.ReplaceText_InCorner(Data("BT 1 0 0 1 10 10 Tm (ab) Tj 1 0 0 1 500 500 Tm (ab) Tj ET"), Data("ab"), Data("cd"), corner, 0, 0, 100, 100);
 			Assert.Equal("BT 1 0 0 1 10 10 Tm (cd) Tj 1 0 0 1 500 500 Tm (ab) Tj ET", Latin.GetString(corner.ToArray()));
+			System.Globalization.CultureInfo culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+			System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("de-DE");
+			try
+			{
+				corner = new MemoryStream();
+				r.ReplaceText_InCorner(Data("BT 1 0 0 1 99.5 10 Tm (ab) Tj 1 0 0 1 -5 10 Tm (ab) Tj ET"), Data("ab"), Data("cd"), corner, 0, 0, 100, 100);
+				Assert.Equal("BT 1 0 0 1 99.5 10 Tm (cd) Tj 1 0 0 1 -5 10 Tm (ab) Tj ET", Latin.GetString(corner.ToArray()));
+			}
+			finally
+			{
+				System.Threading.Thread.CurrentThread.CurrentCulture = culture;
+			}
 		}
 
 		[Fact]
