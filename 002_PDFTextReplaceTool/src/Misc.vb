@@ -47,12 +47,13 @@ Module Misc
                 End If
             Else
                 If c = 0 Then ind = ind2 : st = ind2
-                If c = ln2 - 1 Then Return ind
+                If c = ln2 - 1 And ind2 = st Then Return ind
                 ' A later character found further on than expected means the bytes are not
-                ' contiguous, so matching restarts from the first character.
+                ' contiguous, so matching restarts from the first character, one byte past the
+                ' failed start.
                 If (c > 0) And (ind2 > st) Then ' we have found the first character, but it is a wrong position
                     'so...
-                    c = 0
+                    c = 0 : st = ind
                     ' Now we must start the loop form the begining 
                 Else
                     c = c + 1
@@ -80,10 +81,11 @@ Module Misc
                     j = j - 1
                 End If
             Else
-                j = ln - 1
+                ' A failed partial match resumes one byte before where it began.
+                i = i + ln - 1 - j : j = ln - 1
             End If
             i = i - 1
-        Loop Until i <= 0
+        Loop Until i < 0
         Return -1
     End Function
     ''' <summary>
@@ -125,7 +127,7 @@ Module Misc
         vlu = Replace(vlu, vbLf, vbCrLf)
         Dim st As String = Nothing
         Dim ind1, ind2, c As Integer
-        c = 1
+        c = 0
         Do
             ind1 = vlu.IndexOf("(", c) + 1
             If ind1 = 0 Then Exit Do

@@ -135,6 +135,15 @@ Public Class ProgramTests
     End Sub
 
     <Fact>
+    Public Sub ByteSearchesFindOnlyWholeOccurrencesAndTextTakesEveryRun()
+        Assert.Equal(-1, Misc.FindString(Latin.GetBytes("a.b"), "ab"))
+        Assert.Equal(1, Misc.FindString(Latin.GetBytes("aab"), "ab"))
+        Assert.Equal(1, Misc.FindStringRev(Latin.GetBytes("xabb"), "ab"))
+        Assert.Equal(0, Misc.FindStringRev(Latin.GetBytes("abx"), "ab"))
+        Assert.Equal("abcd", Misc.StreamToTextOnly("(ab) x (cd)"))
+    End Sub
+
+    <Fact>
     Public Sub PastedLinesBecomeFindEntries()
         Using Form As TextReplacer = LoadedForm()
             Clipboard.SetText("first" & vbLf & "sec" & vbTab & "ond")
