@@ -146,7 +146,7 @@ Module Misc
         If a.Length < 4 Then Return Nothing
         Dim c1(3) As Single
         For c = 0 To 3
-            c1(c) = a(c)
+            c1(c) = Single.Parse(a(c), Globalization.CultureInfo.InvariantCulture)
         Next
         Return c1
     End Function
@@ -158,7 +158,7 @@ Module Misc
         If a.Length < 4 Then Return Nothing
         Dim c1(3) As Single
         For c = 0 To 3
-            c1(c) = a(c)
+            c1(c) = Single.Parse(a(c), Globalization.CultureInfo.InvariantCulture)
         Next
         Dim c2(3) As Single
         ' Corner 0 gives Nothing and values above 4 give four zeros. For a box 0 0 612 792, corner

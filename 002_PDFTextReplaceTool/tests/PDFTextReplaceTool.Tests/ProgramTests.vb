@@ -135,12 +135,19 @@ Public Class ProgramTests
     End Sub
 
     <Fact>
-    Public Sub ByteSearchesFindOnlyWholeOccurrencesAndTextTakesEveryRun()
+    Public Sub ByteSearchesTextRunsAndCropBoxNumbersAreReadAsWritten()
         Assert.Equal(-1, Misc.FindString(Latin.GetBytes("a.b"), "ab"))
         Assert.Equal(1, Misc.FindString(Latin.GetBytes("aab"), "ab"))
         Assert.Equal(1, Misc.FindStringRev(Latin.GetBytes("xabb"), "ab"))
         Assert.Equal(0, Misc.FindStringRev(Latin.GetBytes("abx"), "ab"))
         Assert.Equal("abcd", Misc.StreamToTextOnly("(ab) x (cd)"))
+        Dim Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Assert.Equal(New Single() {0, -1.5F, 612.5F, 792}, Misc.GetCropBox("[0 -1.5 612.5 792]"))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Culture
+        End Try
     End Sub
 
     <Fact>
