@@ -51,8 +51,7 @@ namespace VelneLia
         {
             int Counter = 0;
             // White space is skipped, '>' ends the data and a last odd digit is taken as if 0 followed.
-            string hex = System.Text.Encoding.ASCII.GetString(Arr).Split('>')[0];
-            hex = System.Text.RegularExpressions.Regex.Replace(hex, @"[\0\t\n\f\r ]", "");
+            string hex = MyTextMisc.ClearText(System.Text.Encoding.ASCII.GetString(Arr).Split('>')[0]).Replace(" ", "");
             Arr = System.Text.Encoding.ASCII.GetBytes(hex.Length % 2 == 1 ? hex + "0" : hex);
 
             int sz = Arr.Length;
