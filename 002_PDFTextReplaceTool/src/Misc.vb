@@ -94,10 +94,7 @@ Module Misc
     ''' before the current best: 91 for '[', 60 for '&lt;', otherwise 0.
     ''' </summary>
     Public Function FindWhiteSpace(ByRef testArray() As Byte, ByVal index As Integer, ByRef DelimeterType As Integer) As Integer
-        Dim dt1 As DateTime = Now()
-        Dim ln As Integer
         Dim ind As Integer = -1
-        ln = testArray.Length - index
         Dim c, c1 As Integer
         Dim Delimeters() As Byte = {13, 10, 32, 0, 9, 12, 91, 60}
         For c1 = 0 To 7
@@ -108,32 +105,27 @@ Module Misc
                 DelimeterType = 0
                 If c1 = 6 Then DelimeterType = 91
                 If c1 = 7 Then DelimeterType = 60
-                ln = ind - index
             End If
         Next
-        Dim dt2 As DateTime = Now()
-        Dim lph As Integer
-        lph = dt2.Minute * 60000 + dt2.Second * 1000 + dt2.Millisecond _
-              - (dt1.Minute * 60000 + dt1.Second * 1000 + dt1.Millisecond)
         Return ind
     End Function
     ''' <summary>
     ''' Joins the text of each parenthesised run, e.g. "T (ab) x (cd)" gives "abcd"; an unclosed "("
     ''' gives Nothing.
     ''' </summary>
-    Public Function StreamToTextOnly(ByVal vlu As String) As String
+    Public Function StreamToTextOnly(ByVal StreamText As String) As String
         'Extract the text between paranthesis
-        If vlu = Nothing Then Return vlu
-        vlu = Replace(vlu, vbLf, vbCrLf)
+        If StreamText = Nothing Then Return StreamText
+        StreamText = Replace(StreamText, vbLf, vbCrLf)
         Dim st As String = Nothing
         Dim ind1, ind2, c As Integer
         c = 0
         Do
-            ind1 = vlu.IndexOf("(", c) + 1
+            ind1 = StreamText.IndexOf("(", c) + 1
             If ind1 = 0 Then Exit Do
-            ind2 = vlu.IndexOf(")", ind1 + 0) + 1
+            ind2 = StreamText.IndexOf(")", ind1) + 1
             If ind2 = 0 Then Return Nothing
-            st = st & Mid(vlu, ind1 + 1, ind2 - ind1 - 1)
+            st = st & Mid(StreamText, ind1 + 1, ind2 - ind1 - 1)
             c = ind2
         Loop
         Return st

@@ -56,7 +56,7 @@ Public Class TextReplacer
         If RadioButton_AllPages.Checked Then Return True
 
         ReplyFromBox = Me.CustomPagesList.Text
-        MyArray = ReplyFromBox.Split(Convert.ToChar(","))
+        MyArray = ReplyFromBox.Split(","c)
 
         ArraySize = MyArray.Length
         If ArraySize = 0 Then Return True
@@ -123,10 +123,10 @@ Public Class TextReplacer
 
         Me.ListView2.Items.Clear()
 
-        Dim xxx As Integer
-        For xxx = 0 To Me.FindMatches.Count - 1
-            Me.ListView2.Items.Add(Me.FindMatches.FindWhat(xxx))
-            Me.ListView2.Items(xxx).SubItems.Insert(1, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, Me.FindMatches.ReplaceWith(xxx)))
+        Dim PairIndex As Integer
+        For PairIndex = 0 To Me.FindMatches.Count - 1
+            Me.ListView2.Items.Add(Me.FindMatches.FindWhat(PairIndex))
+            Me.ListView2.Items(PairIndex).SubItems.Insert(1, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, Me.FindMatches.ReplaceWith(PairIndex)))
         Next
         ' ListView2 always ends with a "[ Empty ]" row that stands for the next new pair. Start
         ' and SavePreset read only up to Count - 2 to leave it out.
@@ -141,11 +141,11 @@ Public Class TextReplacer
         SelectFiles()
     End Sub
     Private Function SelectFiles() As Boolean
-        Dim xxx As Integer
+        Dim FileIndex As Integer
         Dim ItemsOk As Boolean
         Dim DirPosition As Integer
-        Dim ZZZ As Integer
-        Dim UUU As Integer
+        Dim ItemIndex As Integer
+        Dim NewItemIndex As Integer
 
 
         DoWork = True
@@ -164,13 +164,13 @@ Public Class TextReplacer
             Me.ProgressBar.Maximum = OpenFileDialog1.FileNames.Length - 1
             Me.ProgressBar.Visible = True
 
-            For xxx = 0 To OpenFileDialog1.FileNames.Length - 1
+            For FileIndex = 0 To OpenFileDialog1.FileNames.Length - 1
                 ItemsOk = True
-                For ZZZ = 0 To Me.ListView1.Items.Count - 1
+                For ItemIndex = 0 To Me.ListView1.Items.Count - 1
                     ' Duplicates are found by full path in subitem 3. The message appears only
                     ' when a single file was picked; in a multi-selection duplicates are skipped
                     ' silently.
-                    If Me.ListView1.Items(ZZZ).SubItems(3).Text = OpenFileDialog1.FileNames(xxx).ToString Then
+                    If Me.ListView1.Items(ItemIndex).SubItems(3).Text = OpenFileDialog1.FileNames(FileIndex).ToString Then
                         If OpenFileDialog1.FileNames.Length = 1 Then
                             MsgBox("This file is already in the list.", MsgBoxStyle.Exclamation)
                         Else
@@ -181,21 +181,20 @@ Public Class TextReplacer
                 Next
 
                 If ItemsOk Then
-                    Dim NewFile As String = OpenFileDialog1.FileNames(xxx).ToString
                     ' Image 3 is the PDF icon in ImageList1.
-                    Me.ListView1.Items.Add(GetShortFilePath(OpenFileDialog1.FileNames(xxx).ToString), 3)
-                    UUU = Me.ListView1.Items.Count - 1
-                    Me.ListView1.Items(UUU).SubItems.Insert(1, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, ""))
-                    Me.ListView1.Items(UUU).SubItems.Insert(2, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, ""))
+                    Me.ListView1.Items.Add(GetShortFilePath(OpenFileDialog1.FileNames(FileIndex).ToString), 3)
+                    NewItemIndex = Me.ListView1.Items.Count - 1
+                    Me.ListView1.Items(NewItemIndex).SubItems.Insert(1, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, ""))
+                    Me.ListView1.Items(NewItemIndex).SubItems.Insert(2, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, ""))
                     ' Subitem 3 keeps the full source path for duplicate checks, opening and
                     ' saving.
-                    Me.ListView1.Items(UUU).SubItems.Insert(3, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, OpenFileDialog1.FileNames(xxx).ToString))
+                    Me.ListView1.Items(NewItemIndex).SubItems.Insert(3, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, OpenFileDialog1.FileNames(FileIndex).ToString))
                     ' Subitem 4 starts as the source path and is replaced by the saved file's path
                     ' after a successful save.
-                    Me.ListView1.Items(UUU).SubItems.Insert(4, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, OpenFileDialog1.FileNames(xxx).ToString))
+                    Me.ListView1.Items(NewItemIndex).SubItems.Insert(4, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, OpenFileDialog1.FileNames(FileIndex).ToString))
                 End If
 
-                ProgressBar.Value = xxx
+                ProgressBar.Value = FileIndex
             Next
 
             ' Set only when no destination exists yet: a "Changed" folder beside the first picked
@@ -235,8 +234,8 @@ Public Class TextReplacer
     End Function
 
     Private Sub Start()
-        Dim xxx As Integer
-        Dim ZZZ As Integer
+        Dim ItemIndex As Integer
+        Dim RowIndex As Integer
         Dim UserAnswer As Integer
         Dim UserAnswerSet As Boolean
         Dim AutoSkip As Boolean
@@ -266,8 +265,8 @@ Public Class TextReplacer
             Me.FindMatches.Clear()
             ' Advanced tab: every list row except the trailing placeholder. On the Full Text tab
             ' FindMatches is left as it was last built.
-            For ZZZ = 0 To Me.ListView2.Items.Count - 2
-                Me.FindMatches.Add(Me.ListView2.Items(ZZZ).Text, Me.ListView2.Items(ZZZ).SubItems(1).Text)
+            For RowIndex = 0 To Me.ListView2.Items.Count - 2
+                Me.FindMatches.Add(Me.ListView2.Items(RowIndex).Text, Me.ListView2.Items(RowIndex).SubItems(1).Text)
             Next
         End If
 
@@ -314,29 +313,29 @@ Public Class TextReplacer
         StopProcess = False
         Me.StopThis.Visible = True
 
-        For xxx = 0 To Me.ListView1.Items.Count - 1
+        For ItemIndex = 0 To Me.ListView1.Items.Count - 1
 
             ' Reset so a row saved in an earlier run stops offering View Changed File until it is
             ' saved again.
-            Me.ListView1.Items(xxx).ForeColor = Drawing.Color.Black
-            Me.ListView1.Items(xxx).SubItems(1).Text = "Loading..."
-            Me.ListView1.Items(xxx).SubItems(2).Text = ""
-            Me.CurrentFileText.Text = Me.ListView1.Items(xxx).SubItems(3).Text
+            Me.ListView1.Items(ItemIndex).ForeColor = Drawing.Color.Black
+            Me.ListView1.Items(ItemIndex).SubItems(1).Text = "Loading..."
+            Me.ListView1.Items(ItemIndex).SubItems(2).Text = ""
+            Me.CurrentFileText.Text = Me.ListView1.Items(ItemIndex).SubItems(3).Text
             ' One PDFManipulations per file, disposed at the end of the iteration or just before
             ' Exit For when stopped.
-            LocalPDFDocument = New PDFManipulations(Me.ListView1.Items(xxx).SubItems(3).Text, AppValidator.LicenseKey)
+            LocalPDFDocument = New PDFManipulations(Me.ListView1.Items(ItemIndex).SubItems(3).Text, AppValidator.LicenseKey)
 
-            Me.ProgressBar.Value = xxx
+            Me.ProgressBar.Value = ItemIndex
             My.Application.DoEvents()
 
-            Me.CurrentListViewItem = xxx
+            Me.CurrentListViewItem = ItemIndex
             LocalPDFDocument.Document.Parse()
 
             If LocalPDFDocument.Document.isParsed Then
 
                 LocalEntriesCount = 0
-                Me.ListView1.Items(xxx).SubItems(1).Text = "Searching..."
-                Me.ListView1.Items(xxx).SubItems(2).Text = "0"
+                Me.ListView1.Items(ItemIndex).SubItems(1).Text = "Searching..."
+                Me.ListView1.Items(ItemIndex).SubItems(2).Text = "0"
 
                 Me.BackgroundWorker1.RunWorkerAsync()
 
@@ -347,7 +346,7 @@ Public Class TextReplacer
                 Do : My.Application.DoEvents() : Loop Until Me.BackgroundWorker1.IsBusy = False
 
                 If StopProcess Then
-                    Me.ListView1.Items(xxx).SubItems(1).Text = "Stopped"
+                    Me.ListView1.Items(ItemIndex).SubItems(1).Text = "Stopped"
                     ' Exit For skips the Dispose at the end of the loop body, so it is done here.
                     LocalPDFDocument.Dispose()
                     Exit For
@@ -356,29 +355,29 @@ Public Class TextReplacer
                 ' LocalEntriesCount above 0 is the number of replacements, 0 means nothing
                 ' matched, and -1 marks the file as incompatible.
                 If LocalEntriesCount > 0 Then
-                    Me.ListView1.Items(xxx).SubItems(2).Text = LocalEntriesCount.ToString
-                    Me.SaveFile(xxx, AutoSkip, UserAnswer, UserAnswerSet)
+                    Me.ListView1.Items(ItemIndex).SubItems(2).Text = LocalEntriesCount.ToString
+                    Me.SaveFile(ItemIndex, AutoSkip, UserAnswer, UserAnswerSet)
                     If StopProcess Then
-                        Me.ListView1.Items(xxx).SubItems(1).Text = "Stopped"
+                        Me.ListView1.Items(ItemIndex).SubItems(1).Text = "Stopped"
                         LocalPDFDocument.Dispose()
                         Exit For
                     End If
                 Else
                     If LocalEntriesCount = -1 Then
-                        Me.ListView1.Items(xxx).SubItems(2).Text = ""
-                        Me.ListView1.Items(xxx).SubItems(1).Text = "Incompatible"
+                        Me.ListView1.Items(ItemIndex).SubItems(2).Text = ""
+                        Me.ListView1.Items(ItemIndex).SubItems(1).Text = "Incompatible"
                     Else
-                        Me.ListView1.Items(xxx).SubItems(2).Text = "0"
-                        Me.ListView1.Items(xxx).SubItems(1).Text = "Not Found"
+                        Me.ListView1.Items(ItemIndex).SubItems(2).Text = "0"
+                        Me.ListView1.Items(ItemIndex).SubItems(1).Text = "Not Found"
                     End If
                 End If
             Else
                 ' A document that did not parse is Inaccessible if it could not be loaded;
                 ' otherwise it is marked incompatible.
                 If LocalPDFDocument.Document.isLoaded = False Then
-                    Me.ListView1.Items(xxx).SubItems(1).Text = "Inaccessible"
+                    Me.ListView1.Items(ItemIndex).SubItems(1).Text = "Inaccessible"
                 Else
-                    Me.ListView1.Items(xxx).SubItems(1).Text = "Incompatibile"
+                    Me.ListView1.Items(ItemIndex).SubItems(1).Text = "Incompatibile"
                 End If
             End If
             Me.LocalPDFDocument.Dispose()
@@ -424,12 +423,12 @@ Public Class TextReplacer
         If System.IO.File.Exists(NewFilename) And Me.isToReplace.Checked = False Then
             Me.ListView1.Items(i).SubItems(1).Text = "Found"
 
-            ' UserAnswer 0 means the user has not been asked yet. 6 is the Yes result of MsgBox,
-            ' so a remembered Yes overwrites later conflicts without asking again.
+            ' UserAnswer 0 means the user has not been asked yet. A remembered Yes
+            ' overwrites later conflicts without asking again.
             If UserAnswer = 0 Then
                 UserAnswer = MsgBox("File: " & NewFilename & " Already exist." & vbCrLf & "Do you want to overwrite it?", MsgBoxStyle.Critical Or MsgBoxStyle.YesNo Or MsgBoxStyle.Question)
             End If
-            If UserAnswer = 6 Then
+            If UserAnswer = MsgBoxResult.Yes Then
                 Try
                     System.IO.File.Delete(NewFilename)
                 Catch ex As Exception
@@ -440,7 +439,7 @@ Public Class TextReplacer
                 End Try
             End If
 
-            If UserAnswer <> 6 Then
+            If UserAnswer <> MsgBoxResult.Yes Then
 
                 ' Repeats the Save As dialog until the file is saved, skipped, or the run is
                 ' cancelled. Once AutoSkip is set, later conflicts leave the loop at once with no
@@ -852,10 +851,9 @@ Public Class TextReplacer
     ''' "C:\a\b\file.pdf", then "C:\...\b\file.pdf", and if neither fits it returns
     ''' "C:\...\...\file.pdf".
     ''' </summary>
-    Public Function GetShortFilePath(ByVal vlu As String) As String
+    Public Function GetShortFilePath(ByVal FullPath As String) As String
         Dim MyArray() As String
         Dim TestStr As String
-        Dim RealStr As String
         Dim FirstPart As String
 
         Dim MaxColumnWidth As Integer
@@ -863,22 +861,22 @@ Public Class TextReplacer
 
         MaxColumnWidth = Me.ListView1.Columns(0).Width
 
-        MyArray = vlu.Split(IO.Path.DirectorySeparatorChar)
+        MyArray = FullPath.Split(IO.Path.DirectorySeparatorChar)
 
         FirstPart = MyArray(0) & IO.Path.DirectorySeparatorChar
-        For xxx = 1 To MyArray.Length - 2
+        For FirstShown = 1 To MyArray.Length - 2
             TestStr = FirstPart
-            For yyy = xxx To MyArray.Length - 1
-                TestStr = TestStr & MyArray(yyy)
-                If yyy <> MyArray.Length - 1 Then TestStr = TestStr & IO.Path.DirectorySeparatorChar
-            Next yyy
+            For PartIndex = FirstShown To MyArray.Length - 1
+                TestStr = TestStr & MyArray(PartIndex)
+                If PartIndex <> MyArray.Length - 1 Then TestStr = TestStr & IO.Path.DirectorySeparatorChar
+            Next PartIndex
             ' Measured in the list's own font and compared strictly below the column width.
             CurrentWidth = GetStringWidth(TestStr, Me.ListView1.Font)
             If CurrentWidth < MaxColumnWidth Then
                 Return TestStr
             End If
             FirstPart = FirstPart & "..." & IO.Path.DirectorySeparatorChar
-        Next xxx
+        Next FirstShown
 
         FirstPart = FirstPart & MyArray(MyArray.Length - 1)
         Return FirstPart
@@ -1033,7 +1031,6 @@ Public Class TextReplacer
         myFile = New System.IO.FileInfo(FilePath)
         FilePath = myFile.FullName
 
-        Dim NewFile As String = FilePath
         Me.ListView1.Items.Add(GetShortFilePath(FilePath), 3)
         Me.ListView1.Items(0).SubItems.Insert(1, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, ""))
         Me.ListView1.Items(0).SubItems.Insert(2, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, ""))
@@ -1292,7 +1289,7 @@ Public Class TextReplacer
         ReplyFromBox = Replace(Replace(My.Computer.Clipboard.GetText, vbCrLf, vbCr), vbLf, vbCr)
         If ReplyFromBox = Nothing Then Exit Sub
 
-        MyArray = ReplyFromBox.Split(Convert.ToChar(13))
+        MyArray = ReplyFromBox.Split(ControlChars.Cr)
         Dim ArraySize As Integer
         ArraySize = MyArray.Length
         If ArraySize > 1000 Then
