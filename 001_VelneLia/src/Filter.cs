@@ -12,13 +12,13 @@ namespace VelneLia
             MyTextMisc = new TextMethods();
         }
 
-        public byte[] DecompressStream(byte[] __unnamed000, string CompressionMethod)
+        public byte[] DecompressStream(byte[] Arr, string CompressionMethod)
         {
             int i;
             byte[] arr;
 
             string[] arrFilter=MyTextMisc.ParseArray(CompressionMethod);
-            arr = __unnamed000;
+            arr = Arr;
 
             for (i=0; i < arrFilter.Length; i++)
             {

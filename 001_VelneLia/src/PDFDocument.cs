@@ -445,11 +445,11 @@ namespace VelneLia
 			s += "startxref\r\n" + Convert.ToString(DataStream.Length +  FinalArray) + "\r\n%%EOF\r\n";
 
 
-			byte[] __TEMP_ARRAY = Encoding.ASCII.GetBytes(s);
+			byte[] TrailerArray = Encoding.ASCII.GetBytes(s);
 
 			ObjectStreamPosition = IncrementalUpdate.Length;
-			Array.Resize(ref IncrementalUpdate, __TEMP_ARRAY.Length + ObjectStreamPosition);
-			Array.ConstrainedCopy(__TEMP_ARRAY, 0, IncrementalUpdate, ObjectStreamPosition, __TEMP_ARRAY.Length);
+			Array.Resize(ref IncrementalUpdate, TrailerArray.Length + ObjectStreamPosition);
+			Array.ConstrainedCopy(TrailerArray, 0, IncrementalUpdate, ObjectStreamPosition, TrailerArray.Length);
 
 			DataStream.Position = DataStream.Length;
 			DataStream.Write(IncrementalUpdate, 0, IncrementalUpdate.Length);

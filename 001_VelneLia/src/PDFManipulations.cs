@@ -21,7 +21,7 @@ namespace VelneLia
 			Document = new PDFDocument(FileName_);
 		}
 		
-		public int FindObjectByText(string FindWhat, bool CaseSensative)
+		public int FindObjectByText(string FindWhat, bool CaseSensitive)
 		{
 			string _text;
 			byte[] _stream;
@@ -32,7 +32,7 @@ namespace VelneLia
 					_stream = Document.GetStream(_streamname);
 					if (_stream.Length > 0) {
 						_text = new TextState(_stream).To_String;
-						if (CaseSensative) {
+						if (CaseSensitive) {
 							if (_text.IndexOf(FindWhat, StringComparison.Ordinal) != -1) {
 								// Found it!
 								return _i;
@@ -50,14 +50,14 @@ namespace VelneLia
 			return -1;
 		}
 		
-		public int FindTextInStream(byte[] FindWhere, string FindWhat, bool CaseSensative)
+		public int FindTextInStream(byte[] FindWhere, string FindWhat, bool CaseSensitive)
 		{
 			int _position, _n = 0;
 			TextState _FindWhere = new TextState(FindWhere);
 			_FindWhere.Parse();
 			_position = 0;
 			for (;;) {
-				if (CaseSensative) {
+				if (CaseSensitive) {
 					_position = _FindWhere.To_String.IndexOf(FindWhat, _position, StringComparison.Ordinal);
 				} else {
 					_position = _FindWhere.To_String.IndexOf(FindWhat, _position, StringComparison.OrdinalIgnoreCase);
@@ -77,7 +77,7 @@ namespace VelneLia
 			return _n;
 		}
 		
-		public byte[] ReplaceTextInStream(byte[] FindWhere, string FindWhat, string ReplaceWith, bool CaseSensative)
+		public byte[] ReplaceTextInStream(byte[] FindWhere, string FindWhat, string ReplaceWith, bool CaseSensitive)
 		{
 			ReplaceTextInStream_Count = 0;
 			int _position;
@@ -86,7 +86,7 @@ namespace VelneLia
 			
 			_position = 0;
 			for (;;) {
-				if (CaseSensative) {
+				if (CaseSensitive) {
 					_position = _FindWhere.To_String.IndexOf(FindWhat, _position, StringComparison.Ordinal);
 				} else {
 					_position = _FindWhere.To_String.IndexOf(FindWhat, _position, StringComparison.OrdinalIgnoreCase);
@@ -166,7 +166,7 @@ namespace VelneLia
 			return Index;
 		}
 		
-		public int ReplaceText(string[] FindWhat, string[] ReplaceWith, bool AsFullText, int Corner, int[] CustomPages, bool CaseSensative)
+		public int ReplaceText(string[] FindWhat, string[] ReplaceWith, bool AsFullText, int Corner, int[] CustomPages, bool CaseSensitive)
 		{
 			if (FindWhat.Length == 0) {
 				return -1;
@@ -191,7 +191,7 @@ namespace VelneLia
 			while (_qq <= _pages.Length) {
 				bool _selected = (CustomPages.Length == 0) || (Array.IndexOf<int>(CustomPages, _qq) != -1);
 				if (_selected) {
-					int _current_replaced = this.ReplceTextInPage(_pages[_qq - 1], FindWhat, ReplaceWith, AsFullText, Corner, CaseSensative);
+					int _current_replaced = this.ReplaceTextInPage(_pages[_qq - 1], FindWhat, ReplaceWith, AsFullText, Corner, CaseSensitive);
 					if (_current_replaced > 0) {
 						if (Array.IndexOf<int>(this.ModifiedPages, _qq) == -1) {
 							Array.Resize<int>(ref ModifiedPages, ModifiedPages.Length + 1);
@@ -322,7 +322,7 @@ namespace VelneLia
 			return true;
 		}
 		
-		public int ReplceTextInPage(string PageID, string[] FindWhat, string[] ReplaceWith, bool AsFullText, int Corner, bool CaseSensative)
+		public int ReplaceTextInPage(string PageID, string[] FindWhat, string[] ReplaceWith, bool AsFullText, int Corner, bool CaseSensitive)
 		{
 			int _i;
 			PDFObject tmp;
@@ -369,9 +369,9 @@ namespace VelneLia
 						_tocompare = FindWhat[_i];
 						_rep = ReplaceWith[_i];
 					}
-					int _count = FindTextInStream(_NewContent, _tocompare, CaseSensative);
+					int _count = FindTextInStream(_NewContent, _tocompare, CaseSensitive);
 					if (_count > 0) {
-						_NewContent = ReplaceTextInStream(_NewContent, _tocompare, _rep, CaseSensative);
+						_NewContent = ReplaceTextInStream(_NewContent, _tocompare, _rep, CaseSensitive);
 						_cur_replaced = _count + _cur_replaced;
 					}
 				}

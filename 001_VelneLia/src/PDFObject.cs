@@ -107,8 +107,8 @@ namespace VelneLia {
             this.DictionaryValue = new Dictionary();
         }
 
-        public int AddOption(string Vlu1, string Vlu2, int DictionaryParent, int Level) {
-            return this.DictionaryValue.Add(Vlu1, Vlu2, DictionaryParent, Level);
+        public int AddOption(string OptionName, string OptionValue, int DictionaryParent, int Level) {
+            return this.DictionaryValue.Add(OptionName, OptionValue, DictionaryParent, Level);
         }
 
         public string ObjectIdentifier() {

@@ -18,7 +18,7 @@ namespace VelneLia
 			string[] _data;
 			int _datapos;
 			bool _sawquote;
-			bool _sawdash;
+			bool _sawbackslash;
 			
 			string[] substarr = null;
 			try {
@@ -33,7 +33,7 @@ namespace VelneLia
 			_data[1] = "";
 			
 			
-			_sawdash = false;
+			_sawbackslash = false;
 			
 			for (int _lines = 0; _lines < substarr.Length; _lines++) {
 				if (_lines == 1000) {
@@ -54,9 +54,9 @@ namespace VelneLia
 				_data[1] = "";
 				_datapos = 0;
 				_sawquote = false;
-				_sawdash = false;
+				_sawbackslash = false;
 				for (i = 0; i < _line.Length; i++) {
-					if ((_line[i] == Convert.ToChar(34)) && (!_sawdash)) {
+					if ((_line[i] == '"') && (!_sawbackslash)) {
 						if (_sawquote) {
 							if (_datapos == 1) {
 								break;
@@ -78,12 +78,12 @@ namespace VelneLia
 						if (!_sawquote) {
 							continue;
 						}
-						if (_sawdash) {
+						if (_sawbackslash) {
 							_data[_datapos] = _data[_datapos] + _line[i];
-							_sawdash = false;
+							_sawbackslash = false;
 						} else {
-							if (_line[i] == Convert.ToChar(92)) {
-								_sawdash = true;
+							if (_line[i] == '\\') {
+								_sawbackslash = true;
 								continue;
 							}
 							_data[_datapos] = _data[_datapos] + _line[i];
@@ -131,8 +131,7 @@ namespace VelneLia
 				_rw = this.ReplaceWith[i];
 				_rw = _rw.Replace("\\", "\\\\");
 				_rw = _rw.Replace("\"", "\\\"");
-				string _TempFileRead = "\"";
-				_res = _TempFileRead + _fi + "\" -> \"" + _rw + _TempFileRead;
+				_res = "\"" + _fi + "\" -> \"" + _rw + "\"";
 				_Preset[i + 2] = _res;
 				i++;
 			}
