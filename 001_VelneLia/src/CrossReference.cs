@@ -30,9 +30,8 @@ namespace VelneLia
             xref_start = Index;
             xref_end = 0;
 
-            TextMethods mtf = new TextMethods();
-            MyTextMisc = mtf;
-            XRefOk = mtf.CompareEntry(DataStream, "xref", Index);
+            MyTextMisc = new TextMethods();
+            XRefOk = MyTextMisc.CompareEntry(DataStream, "xref", Index);
             if (XRefOk)
             {
                 int Space;
@@ -58,22 +57,15 @@ namespace VelneLia
                     DataStream.Read(bytes, 0, tkLength);
                     MyString = System.Text.Encoding.ASCII.GetString(bytes, 0, tkLength).Trim();
 
-                    try
+                    Space = MyString.IndexOf(' ');
+                    if ((Space != -1) & (Space != 0) & (Space != (MyString.Length - 1)))
                     {
-                        
-                        Space = MyString.IndexOf(' ');
-                        if ((Space != -1) & (Space != 0) & (Space != (MyString.Length - 1)))
-                        {
-                            Temp = MyString.Substring(0, Space);
-                            StartObject = Convert.ToInt32(Temp);
-                            Temp = MyString.Substring(Space + 1, (MyString.Length - Space) - 1);
-                            EndObject = Convert.ToInt32(Temp);
-                        }
-                        else break;
+                        Temp = MyString.Substring(0, Space);
+                        StartObject = Convert.ToInt32(Temp);
+                        Temp = MyString.Substring(Space + 1, (MyString.Length - Space) - 1);
+                        EndObject = Convert.ToInt32(Temp);
                     }
-                    finally
-                    {
-                    }
+                    else break;
                     if ((EndObject < 0) || (EndObject > (DataStream.Length - NextLine) / 20)) break;
                     Index = MyTextMisc.IndexOfNextLine(DataStream, NextLine);
                     p = EndObject + Count;
@@ -87,7 +79,7 @@ namespace VelneLia
                         int i = linehead;
                         p = Index + 17;
                         ObjNum = StartObject - linehead;
-                        int l = (EndObject -1) + 1;
+                        int l = EndObject;
                         do
                         {
 

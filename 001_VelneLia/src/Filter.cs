@@ -137,13 +137,7 @@ namespace VelneLia
                 {
                     break;
                 }
-                try
-                {
-                    output.Write(Buff,0,count);
-                }
-                finally
-                {
-                }
+                output.Write(Buff,0,count);
                 if (AdjustBuffer) break;
             }
             output.Flush();

@@ -176,7 +176,7 @@ namespace VelneLia
 		{
 			int Level = -1;
 			int i;
-			string[] Options = DictionaryOptionName.Split(Convert.ToChar("/"));
+			string[] Options = DictionaryOptionName.Split('/');
 			string PointsTo;
 			int TempObjectIndex = ObjectIndex;
 
@@ -324,7 +324,7 @@ namespace VelneLia
 		public string GetDictionaryValue(int ObjectIndex, string OptionName)
 		{
 			int i;
-			string[] Options = OptionName.Split(Convert.ToChar("/"));
+			string[] Options = OptionName.Split('/');
 			int Level = -1;
 			string PointsTo;
 			
@@ -350,7 +350,7 @@ namespace VelneLia
 				}
 				else
 				{					
-					return this.Objects[ObjectIndex].DictionaryValue.ValueOf(Options[i], Level);;
+					return this.Objects[ObjectIndex].DictionaryValue.ValueOf(Options[i], Level);
 				}
 			}
 		
@@ -413,7 +413,7 @@ namespace VelneLia
 					Array.Resize(ref IncrementalUpdate,  PDFObjectArray.Length + ObjectStreamPosition);
 					Array.ConstrainedCopy(PDFObjectArray, 0, IncrementalUpdate, ObjectStreamPosition, PDFObjectArray.Length);
 						
-					Objects[i].StartLocation = (int)ObjectStreamPosition + ExistingLength;
+					Objects[i].StartLocation = ObjectStreamPosition + ExistingLength;
 
                     if (Objects[i].ObjectNumber > MaxObjectNumber) verificationInt++;
 					
@@ -438,8 +438,8 @@ namespace VelneLia
 			s = "trailer\r\n";
 			d.Add("Size", Convert.ToString(Objects.Length), -1, 0);
 			d.Add("Prev", Convert.ToString(Trailer[0].startxref), -1, 0);
-			d.Add("Root", Convert.ToString(Trailer[0].Dictionary.ValueOf("Root", -1)), -1, 0);
-			d.Add("Info", Convert.ToString(Trailer[0].Dictionary.ValueOf("Info", -1)), -1, 0);
+			d.Add("Root", Trailer[0].Dictionary.ValueOf("Root", -1), -1, 0);
+			d.Add("Info", Trailer[0].Dictionary.ValueOf("Info", -1), -1, 0);
 			s += d.To_String() + "\r\n";
 
 			s += "startxref\r\n" + Convert.ToString(DataStream.Length +  FinalArray) + "\r\n%%EOF\r\n";

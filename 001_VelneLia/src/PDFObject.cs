@@ -59,7 +59,7 @@ namespace VelneLia {
                     byte[] generationBuffer;
                     int parsedObject;
                     byte[] buffer = new byte[length];
-                    DataStream.Position = (long) index;
+                    DataStream.Position = index;
                     DataStream.Read(buffer, 0, whiteSpace[0] - index);
                     parsedObject = Convert.ToInt32(Encoding.ASCII.GetString(buffer, 0, whiteSpace[0] - index));
                     if (parsedObject == object_number) {
@@ -71,7 +71,7 @@ namespace VelneLia {
                             generationLength = end - index;
                             if ((generationLength <= 10) && (generationLength != 0)) {
                                 generationBuffer = new byte[generationLength];
-                                DataStream.Position = (long) index;
+                                DataStream.Position = index;
                                 DataStream.Read(generationBuffer, 0, whiteSpace[0] - index);
                                 parsedGeneration = Convert.ToInt32(Encoding.ASCII.GetString(generationBuffer, 0, whiteSpace[0] - index));
                                 if (parsedGeneration == generation_number) {
@@ -162,7 +162,7 @@ namespace VelneLia {
                 int length = whiteSpace[0] - index;
                 Array.Resize<byte>(ref dst, length);
                 Array.Resize<byte>(ref buffer, length);
-                DataStream.Position = (long) index;
+                DataStream.Position = index;
                 DataStream.Read(buffer, 0, length);
                 Array.ConstrainedCopy(buffer, 0, dst, 0, length);
                 string textline = Encoding.ASCII.GetString(dst, 0, length);

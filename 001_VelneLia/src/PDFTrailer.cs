@@ -23,9 +23,7 @@ namespace VelneLia
 			if(this.startxref != -1)
 			{
 				CrossReference x;
-				int cStartXREF = this.startxref;
-
-				x = new CrossReference(DataStream, cStartXREF);
+				x = new CrossReference(DataStream, this.startxref);
 				this.XREF = x;
 				
 				if(x.XRefOk)
@@ -109,7 +107,7 @@ namespace VelneLia
 			Length1 = Index2 - Index1;
 
 			TempArray = new byte[Length1];
-			DataStream.Position = (int)ReadPos;
+			DataStream.Position = ReadPos;
 			DataStream.Read(TempArray, 0, Length1);
 			ValueOfXRef = System.Text.Encoding.ASCII.GetString(TempArray, 0, Length1);
 

@@ -530,8 +530,8 @@ namespace VelneLia
 
                     NoAccountBackSlash = false;
 
-                    X = (float) 0.0;
-                    Y = (float) 0.0;
+                    X = 0.0f;
+                    Y = 0.0f;
 
                     DC = new float[6];
                     DC_Index = 0;

@@ -170,7 +170,7 @@ Public Class TextReplacer
                     ' Duplicates are found by full path in subitem 3. The message appears only
                     ' when a single file was picked; in a multi-selection duplicates are skipped
                     ' silently.
-                    If Me.ListView1.Items(ItemIndex).SubItems(3).Text = OpenFileDialog1.FileNames(FileIndex).ToString Then
+                    If Me.ListView1.Items(ItemIndex).SubItems(3).Text = OpenFileDialog1.FileNames(FileIndex) Then
                         If OpenFileDialog1.FileNames.Length = 1 Then
                             MsgBox("This file is already in the list.", MsgBoxStyle.Exclamation)
                         Else
@@ -182,16 +182,16 @@ Public Class TextReplacer
 
                 If ItemsOk Then
                     ' Image 3 is the PDF icon in ImageList1.
-                    Me.ListView1.Items.Add(GetShortFilePath(OpenFileDialog1.FileNames(FileIndex).ToString), 3)
+                    Me.ListView1.Items.Add(GetShortFilePath(OpenFileDialog1.FileNames(FileIndex)), 3)
                     NewItemIndex = Me.ListView1.Items.Count - 1
                     Me.ListView1.Items(NewItemIndex).SubItems.Insert(1, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, ""))
                     Me.ListView1.Items(NewItemIndex).SubItems.Insert(2, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, ""))
                     ' Subitem 3 keeps the full source path for duplicate checks, opening and
                     ' saving.
-                    Me.ListView1.Items(NewItemIndex).SubItems.Insert(3, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, OpenFileDialog1.FileNames(FileIndex).ToString))
+                    Me.ListView1.Items(NewItemIndex).SubItems.Insert(3, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, OpenFileDialog1.FileNames(FileIndex)))
                     ' Subitem 4 starts as the source path and is replaced by the saved file's path
                     ' after a successful save.
-                    Me.ListView1.Items(NewItemIndex).SubItems.Insert(4, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, OpenFileDialog1.FileNames(FileIndex).ToString))
+                    Me.ListView1.Items(NewItemIndex).SubItems.Insert(4, New System.Windows.Forms.ListViewItem.ListViewSubItem(Nothing, OpenFileDialog1.FileNames(FileIndex)))
                 End If
 
                 ProgressBar.Value = FileIndex
@@ -201,12 +201,12 @@ Public Class TextReplacer
             ' file, so "C:\Docs\a.pdf" gives "C:\Docs\Changed\". Mid up to the InStrRev position
             ' keeps the trailing separator.
             If Me.DestinationFolder = Nothing Then
-                DirPosition = InStrRev(OpenFileDialog1.FileNames(0).ToString, IO.Path.DirectorySeparatorChar, -1)
+                DirPosition = InStrRev(OpenFileDialog1.FileNames(0), IO.Path.DirectorySeparatorChar, -1)
                 If DirPosition < 1 Then
                     Me.DestinationFolder = Nothing
                 End If
 
-                Me.DestinationFolder = Mid(OpenFileDialog1.FileNames(0).ToString, 1, DirPosition) & "Changed\"
+                Me.DestinationFolder = Mid(OpenFileDialog1.FileNames(0), 1, DirPosition) & "Changed\"
                 Me.DestFolderText.Text = Me.DestinationFolder
             End If
 
@@ -223,7 +223,7 @@ Public Class TextReplacer
     End Function
 
     Private Function SetFolder() As Boolean
-        Me.FolderBrowserDialog1.SelectedPath = OpenFileDialog1.InitialDirectory.ToString
+        Me.FolderBrowserDialog1.SelectedPath = OpenFileDialog1.InitialDirectory
         Me.FolderBrowserDialog1.Description = "Choose destination folder."
         If FolderBrowserDialog1.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             Me.DestinationFolder = Me.FolderBrowserDialog1.SelectedPath
@@ -682,7 +682,6 @@ Public Class TextReplacer
             TargetEditTop = ClickedRow * Row
 
 
-            Me.Cur_Item = -1
             Me.Cur_Item = ClickedRow + ListView2.TopItem.Index
             Me.Cur_SubItem = i
             ' Editing the placeholder sets isNew, so AddItemIfNeeded can append a fresh
@@ -1020,7 +1019,7 @@ Public Class TextReplacer
         Dim FilePath As String
         Dim myFile As System.IO.FileInfo
 
-        FilePath = My.Application.CommandLineArgs.Item(0).ToString
+        FilePath = My.Application.CommandLineArgs.Item(0)
         If System.IO.File.Exists(FilePath) = False Then
             MsgBox("File '" & FilePath & "' not exist.", MsgBoxStyle.Exclamation)
             Exit Sub
