@@ -22,11 +22,11 @@ namespace VelneLia
 		/// </summary>
 		public int ReplaceText(Stream ValueStream, Stream FindWhatStream, Stream ReplaceWithStream, Stream Buffer)
         {
-            MemoryStream stack1;
+            MemoryStream OriginalBuffer;
             Byte[] Value;
             int i;
 			int SubIndex;
-			MemoryStream ScopBuffer;
+			MemoryStream ReplacementBuffer;
 			int l0 = (int) ValueStream.Length;//размер исходных данных
             Byte b0;
 			int i0;
@@ -52,18 +52,18 @@ namespace VelneLia
                     FindWhatStream.Read(FindWhat, 0, l2);
 
                     Byte b1;
-                    Byte[] ReplaceWhith = new Byte[l1];
+                    Byte[] ReplaceWith = new Byte[l1];
 
                     ReplaceWithStream.Position = 0;
-                    ReplaceWithStream.Read(ReplaceWhith, 0, l1);
+                    ReplaceWithStream.Read(ReplaceWith, 0, l1);
 
-                    ScopBuffer = new MemoryStream();
-                    ScopBuffer.Position = 0;
-                    // stack1 keeps the original bytes of a partial match so they can be restored
-                    // if the match fails. ScopBuffer keeps the replacement bytes lined up one for
-                    // one with those matched bytes.
-                    stack1 = new MemoryStream();
-                    stack1.Position = 0;
+                    ReplacementBuffer = new MemoryStream();
+                    ReplacementBuffer.Position = 0;
+                    // OriginalBuffer keeps the original bytes of a partial match so they can be
+                    // restored if the match fails. ReplacementBuffer keeps the replacement bytes
+                    // lined up one for one with those matched bytes.
+                    OriginalBuffer = new MemoryStream();
+                    OriginalBuffer.Position = 0;
 
                     Buffer.Position = 0;
 
@@ -95,8 +95,8 @@ namespace VelneLia
                                     // 1], so the space must not be the last input byte.
                                     if ((SubIndex > 0) && (b0 == 32) && (Value[i + 1] == 41))
                                     {
-                                        stack1.WriteByte(32);
-                                        ScopBuffer.WriteByte(Value[i]);
+                                        OriginalBuffer.WriteByte(32);
+                                        ReplacementBuffer.WriteByte(Value[i]);
                                     }
                                     else
                                     {
@@ -105,14 +105,14 @@ namespace VelneLia
                                         // letter of the term.
                                         if (SubIndex > 0)
                                         {
-                                            if (stack1 != null) stack1.WriteTo(Buffer);
-                                            stack1.Close();
-                                            stack1 = new MemoryStream();
-                                            stack1.Position = 0;
+                                            if (OriginalBuffer != null) OriginalBuffer.WriteTo(Buffer);
+                                            OriginalBuffer.Close();
+                                            OriginalBuffer = new MemoryStream();
+                                            OriginalBuffer.Position = 0;
 
-                                            ScopBuffer.Close();
-                                            ScopBuffer = new MemoryStream();
-                                            ScopBuffer.Position = 0;
+                                            ReplacementBuffer.Close();
+                                            ReplacementBuffer = new MemoryStream();
+                                            ReplacementBuffer.Position = 0;
                                             SubIndex = 0;
                                         }
 
@@ -152,23 +152,23 @@ namespace VelneLia
                                     //проверка на совпадение
                                     if (Value[i] == FindWhat[SubIndex]) //если совпадает очередная буква
                                     {
-                                        // On the last letter, ScopBuffer holds the first l2 - 1
+                                        // On the last letter, ReplacementBuffer holds the first l2 - 1
                                         // replacement bytes and the rest of the replacement
                                         // follows from index l2 - 1. Example: with "abc" replaced
-                                        // by "x", ScopBuffer holds 'x' and a padding space,
+                                        // by "x", ReplacementBuffer holds 'x' and a padding space,
                                         // nothing more is added, and the output is "x ".
                                         if (SubIndex == l2 - 1) //если все буквы слова проверены
                                         {
-                                            if (ScopBuffer != null) ScopBuffer.WriteTo(Buffer);
-                                            stack1.Close();
-                                            stack1 = new MemoryStream();
-                                            stack1.Position = 0;
+                                            if (ReplacementBuffer != null) ReplacementBuffer.WriteTo(Buffer);
+                                            OriginalBuffer.Close();
+                                            OriginalBuffer = new MemoryStream();
+                                            OriginalBuffer.Position = 0;
 
-                                            ScopBuffer.Close();
-                                            ScopBuffer = new MemoryStream();
-                                            ScopBuffer.Position = 0;
+                                            ReplacementBuffer.Close();
+                                            ReplacementBuffer = new MemoryStream();
+                                            ReplacementBuffer.Position = 0;
 
-                                            if (SubIndex < l1) Buffer.Write(ReplaceWhith, SubIndex, l1 - SubIndex);
+                                            if (SubIndex < l1) Buffer.Write(ReplaceWith, SubIndex, l1 - SubIndex);
 
                                             SubIndex = 0;
                                             Count++;
@@ -179,9 +179,9 @@ namespace VelneLia
                                             // spaces, one for each matched letter, up to the
                                             // letter before the last.
                                             if (SubIndex < l1) 
-                                                ScopBuffer.WriteByte(ReplaceWhith[SubIndex]); //заполни каналайзер потоков
-                                            else ScopBuffer.WriteByte(32);
-                                            stack1.WriteByte(Value[i]);
+                                                ReplacementBuffer.WriteByte(ReplaceWith[SubIndex]); //заполни каналайзер потоков
+                                            else ReplacementBuffer.WriteByte(32);
+                                            OriginalBuffer.WriteByte(Value[i]);
                                             SubIndex++;//перейди к проверке следующего слова
                                         }
                                     }
@@ -200,9 +200,9 @@ namespace VelneLia
                         // the original text and the replacement text in step.
                         if (SubIndex > 0)
                         {
-                            stack1.WriteByte(b0);  //заполни поток
+                            OriginalBuffer.WriteByte(b0);  //заполни поток
 
-                            ScopBuffer.WriteByte(Value[i]);
+                            ReplacementBuffer.WriteByte(Value[i]);
                         }
                         else Buffer.WriteByte(b0);
                         
@@ -220,10 +220,10 @@ namespace VelneLia
                             // the input are written out, and the method stops.
                             if (i0 == l0) //если не нашли - запиши остаток
                             {
-                                if (stack1 != null) stack1.WriteTo(Buffer);
+                                if (OriginalBuffer != null) OriginalBuffer.WriteTo(Buffer);
                                 Buffer.Write(Value, i + 1, l0 - i - 1);
-                                stack1.Close();
-                                ScopBuffer.Close();
+                                OriginalBuffer.Close();
+                                ReplacementBuffer.Close();
                                 
                                 return Count; //Выход из подпрограммы
                             }
@@ -231,8 +231,8 @@ namespace VelneLia
                             if (SubIndex > 0) //если область поиска найдена в процессе проверки на совпадение - заполни потоки
                             {
                                 int l3 = i0 - i;
-                                stack1.Write(Value, i + 1, l3);
-                                ScopBuffer.Write(Value, i + 1, l3);
+                                OriginalBuffer.Write(Value, i + 1, l3);
+                                ReplacementBuffer.Write(Value, i + 1, l3);
                             }
                             else Buffer.Write(Value, i + 1, i0 - i); //если область поиска найдена вне проверки совпадения, запиши настройки
                             // i now points at the '('. The loop's i++ moves past it, and the run
@@ -243,9 +243,9 @@ namespace VelneLia
                     }
 
                     // Writes out any partial match still open at the end of the input, unchanged.
-                    stack1.WriteTo(Buffer);
-                    stack1.Close();
-                    ScopBuffer.Close();
+                    OriginalBuffer.WriteTo(Buffer);
+                    OriginalBuffer.Close();
+                    ReplacementBuffer.Close();
                     return Count;
                 }
                 return 0; //Если ключевое слово пусто
@@ -262,10 +262,10 @@ namespace VelneLia
         {
 			MemoryStream ResultStream = new MemoryStream();
 			ResultStream.Position = 0;
-            MemoryStream stack1;
+            MemoryStream OriginalBuffer;
 			int i;
 			int SubIndex;
-			MemoryStream ScopBuffer;
+			MemoryStream ReplacementBuffer;
 			int l0 = Value.Length;//размер исходных данных
             Byte b0;
             Byte b1;
@@ -282,10 +282,10 @@ namespace VelneLia
                 {
                     l1 = ReplaceWith.Length;//размер заменяющей подстроки
 
-                    ScopBuffer = new MemoryStream();
-                    ScopBuffer.Position = 0;
-                    stack1 = new MemoryStream();
-                    stack1.Position = 0;
+                    ReplacementBuffer = new MemoryStream();
+                    ReplacementBuffer.Position = 0;
+                    OriginalBuffer = new MemoryStream();
+                    OriginalBuffer.Position = 0;
 
                     ResultStream.Position = 0;
                     
@@ -313,21 +313,21 @@ namespace VelneLia
                                     // must not be the last byte.
                                     if ((SubIndex > 0) && (b0 == 32) && (Value[i + 1] == 41))
                                     {
-                                        stack1.WriteByte(32);
-                                        ScopBuffer.WriteByte(Value[i]);
+                                        OriginalBuffer.WriteByte(32);
+                                        ReplacementBuffer.WriteByte(Value[i]);
                                     }
                                     else
                                     {
                                         if (SubIndex > 0)
                                         {
-                                            if (stack1 != null) stack1.WriteTo(ResultStream);
-                                            stack1.Close();
-                                            stack1 = new MemoryStream();
-                                            stack1.Position = 0;
+                                            if (OriginalBuffer != null) OriginalBuffer.WriteTo(ResultStream);
+                                            OriginalBuffer.Close();
+                                            OriginalBuffer = new MemoryStream();
+                                            OriginalBuffer.Position = 0;
 
-                                            ScopBuffer.Close();
-                                            ScopBuffer = new MemoryStream();
-                                            ScopBuffer.Position = 0;
+                                            ReplacementBuffer.Close();
+                                            ReplacementBuffer = new MemoryStream();
+                                            ReplacementBuffer.Position = 0;
                                             SubIndex = 0;
                                         }
 
@@ -374,14 +374,14 @@ namespace VelneLia
                                             // buffered letter.
                                             if (SubIndex == l2 - 1) //если все буквы слова проверены
                                             {
-                                                if (ScopBuffer != null) ScopBuffer.WriteTo(ResultStream);
-                                                stack1.Close();
-                                                stack1 = new MemoryStream();
-                                                stack1.Position = 0;
+                                                if (ReplacementBuffer != null) ReplacementBuffer.WriteTo(ResultStream);
+                                                OriginalBuffer.Close();
+                                                OriginalBuffer = new MemoryStream();
+                                                OriginalBuffer.Position = 0;
 
-                                                ScopBuffer.Close();
-                                                ScopBuffer = new MemoryStream();
-                                                ScopBuffer.Position = 0;
+                                                ReplacementBuffer.Close();
+                                                ReplacementBuffer = new MemoryStream();
+                                                ReplacementBuffer.Position = 0;
 
                                                 if (SubIndex < l1) ResultStream.Write(ReplaceWith, SubIndex, l1 - SubIndex);
 
@@ -391,9 +391,9 @@ namespace VelneLia
                                             else //если не все буквы слова проверены
                                             {
                                                 if (SubIndex < l1) 
-                                                    ScopBuffer.WriteByte(ReplaceWith[SubIndex]); //заполни каналайзер потоков
-                                                else ScopBuffer.WriteByte(32);
-                                                stack1.WriteByte(Value[i]);
+                                                    ReplacementBuffer.WriteByte(ReplaceWith[SubIndex]); //заполни каналайзер потоков
+                                                else ReplacementBuffer.WriteByte(32);
+                                                OriginalBuffer.WriteByte(Value[i]);
                                                 SubIndex++;//перейди к проверке следующего слова
                                             }
                                         }
@@ -408,9 +408,9 @@ namespace VelneLia
 
                         if (SubIndex > 0)
                         {
-                            stack1.WriteByte(b0);  //заполни поток
+                            OriginalBuffer.WriteByte(b0);  //заполни поток
 
-                            ScopBuffer.WriteByte(Value[i]);
+                            ReplacementBuffer.WriteByte(Value[i]);
                         }
                         else ResultStream.WriteByte(b0);
                         
@@ -426,10 +426,10 @@ namespace VelneLia
                             // input are written out, then copied to ResultBuffer.
                             if (i0 == l0) //если не нашли - запиши остаток
                             {
-                                if (stack1 != null) stack1.WriteTo(ResultStream);
+                                if (OriginalBuffer != null) OriginalBuffer.WriteTo(ResultStream);
                                 ResultStream.Write(Value, i + 1, l0 - i - 1);
-                                stack1.Close();
-                                ScopBuffer.Close();
+                                OriginalBuffer.Close();
+                                ReplacementBuffer.Close();
 
                                 ResultStream.Position = 0;
                                 ResultStream.Read(ResultBuffer, 0, (int) ResultStream.Length);
@@ -440,8 +440,8 @@ namespace VelneLia
                             if (SubIndex > 0) //если область поиска найдена в процессе проверки на совпадение - заполни потоки
                             {
                                 int l3 = i0 - i;
-                                stack1.Write(Value, i + 1, l3);
-                                ScopBuffer.Write(Value, i + 1, l3);
+                                OriginalBuffer.Write(Value, i + 1, l3);
+                                ReplacementBuffer.Write(Value, i + 1, l3);
                             }
                             else ResultStream.Write(Value, i + 1, i0 - i); //если область поиска найдена вне проверки совпадения, запиши настройки
                             i = i0;//Перейти к следующей позиции
@@ -451,9 +451,9 @@ namespace VelneLia
 
                     // Writes out any partial match still open at the end. Unlike the stream
                     // overload, the result is then copied into ResultBuffer.
-                    stack1.WriteTo(ResultStream);
-                    stack1.Close();
-                    ScopBuffer.Close();
+                    OriginalBuffer.WriteTo(ResultStream);
+                    OriginalBuffer.Close();
+                    ReplacementBuffer.Close();
                     ResultStream.Position = 0;
                     ResultStream.Read(ResultBuffer, 0, (int) ResultStream.Length);
                     ResultStream.Close();
@@ -472,10 +472,10 @@ namespace VelneLia
         public int ReplaceText_InCorner(Stream ValueStream, Stream FindWhatStream, Stream ReplaceWithStream, Stream Buffer, float CropBoxLeft, float CropBoxTop, float CropBoxWidth, float CropBoxHeight)
 		{
 			Byte[] Value;
-            MemoryStream stack1;
+            MemoryStream OriginalBuffer;
 			int SubIndex;
 
-			MemoryStream ScopBuffer;
+			MemoryStream ReplacementBuffer;
 			int l0 = (int) ValueStream.Length;//размер исходных данных
 			int i;
 			Byte b0;
@@ -489,10 +489,10 @@ namespace VelneLia
 			int l2 = (int) FindWhatStream.Length;//размер ключевого слова
 
 			//память на расчет координаты
-			float[] DC;
-			string CurrentNumer;
+			float[] Operands;
+			string CurrentNumber;
 			string CurrentOperator;
-			int DC_Index;
+			int OperandIndex;
 			float Y;
 			float X;
 
@@ -511,17 +511,17 @@ namespace VelneLia
                     FindWhatStream.Read(FindWhat, 0, l2);
 
                     Byte b1;
-                    Byte[] R_W = new Byte[l1];
+                    Byte[] ReplaceWith = new Byte[l1];
 
                     ReplaceWithStream.Position = 0;
-                    ReplaceWithStream.Read(R_W, 0, l1);
+                    ReplaceWithStream.Read(ReplaceWith, 0, l1);
 
                     // Here the side buffers are emptied with SetLength(0) and reused, so one pair
                     // of streams serves the whole call.
-                    ScopBuffer = new MemoryStream();
-                    ScopBuffer.Position = 0;
-                    stack1 = new MemoryStream();
-                    stack1.Position = 0;
+                    ReplacementBuffer = new MemoryStream();
+                    ReplacementBuffer.Position = 0;
+                    OriginalBuffer = new MemoryStream();
+                    OriginalBuffer.Position = 0;
 
                     Buffer.Position = 0;
 
@@ -533,11 +533,11 @@ namespace VelneLia
                     X = 0.0f;
                     Y = 0.0f;
 
-                    DC = new float[6];
-                    DC_Index = 0;
+                    Operands = new float[6];
+                    OperandIndex = 0;
 
                     CurrentOperator = string.Empty;
-                    CurrentNumer = string.Empty;
+                    CurrentNumber = string.Empty;
 
                     Count = 0;
                     for (i = 0; i < l0; i++) //цикл перебора значений
@@ -556,19 +556,19 @@ namespace VelneLia
                                 {
                                     if ((SubIndex > 0) && (b0 == 32) && (Value[i + 1] == 41))
                                     {
-                                        stack1.WriteByte(32);
-                                        ScopBuffer.WriteByte(Value[i]);
+                                        OriginalBuffer.WriteByte(32);
+                                        ReplacementBuffer.WriteByte(Value[i]);
                                     }
                                     else
                                     {
                                         if (SubIndex > 0)
                                         {
-                                            if (stack1 != null) stack1.WriteTo(Buffer);
-                                            stack1.SetLength(0);
-                                            stack1.Position = 0;
+                                            if (OriginalBuffer != null) OriginalBuffer.WriteTo(Buffer);
+                                            OriginalBuffer.SetLength(0);
+                                            OriginalBuffer.Position = 0;
 
-                                            ScopBuffer.SetLength(0);
-                                            ScopBuffer.Position = 0;
+                                            ReplacementBuffer.SetLength(0);
+                                            ReplacementBuffer.Position = 0;
 
                                             SubIndex = 0;
                                         }
@@ -612,9 +612,9 @@ namespace VelneLia
                                                 // position.
                                                 if ((X >= CropBoxLeft) && (X < CropBoxLeft + CropBoxWidth) && (Y >= CropBoxTop) && (Y < CropBoxTop + CropBoxHeight))
                                                 {
-                                                    ScopBuffer.WriteTo(Buffer);
+                                                    ReplacementBuffer.WriteTo(Buffer);
 
-                                                    if (SubIndex < l1) Buffer.Write(R_W, SubIndex, l1 - SubIndex);
+                                                    if (SubIndex < l1) Buffer.Write(ReplaceWith, SubIndex, l1 - SubIndex);
                                                     Count++;
                                                 }
                                                 else
@@ -622,24 +622,24 @@ namespace VelneLia
                                                     // The match lies outside the rectangle, so the
                                                     // buffered original letters and the current last
                                                     // letter are written back as they were.
-                                                    stack1.WriteTo(Buffer);
+                                                    OriginalBuffer.WriteTo(Buffer);
                                                     Buffer.WriteByte(Value[i]);
                                                 }
 
-                                                stack1.SetLength(0);
-                                                stack1.Position = 0;
+                                                OriginalBuffer.SetLength(0);
+                                                OriginalBuffer.Position = 0;
 
-                                                ScopBuffer.SetLength(0);
-                                                ScopBuffer.Position = 0;
+                                                ReplacementBuffer.SetLength(0);
+                                                ReplacementBuffer.Position = 0;
                                                 
                                                 SubIndex = 0;
                                             }
                                             else//если не все буквы слова проверены
                                             {
                                                 if (SubIndex < l1) 
-                                                    ScopBuffer.WriteByte(R_W[SubIndex]);//заполни каналайзер потоков
-                                                else ScopBuffer.WriteByte(32);
-                                                stack1.WriteByte(Value[i]);
+                                                    ReplacementBuffer.WriteByte(ReplaceWith[SubIndex]);//заполни каналайзер потоков
+                                                else ReplacementBuffer.WriteByte(32);
+                                                OriginalBuffer.WriteByte(Value[i]);
                                                 SubIndex++;//перейди к проверке следующего слова
                                             }
                                         }
@@ -653,9 +653,9 @@ namespace VelneLia
 
                         if (SubIndex > 0)
                         {
-                            stack1.WriteByte(b0);//заполни поток
+                            OriginalBuffer.WriteByte(b0);//заполни поток
 
-                            ScopBuffer.WriteByte(Value[i]);
+                            ReplacementBuffer.WriteByte(Value[i]);
                         }
                         else Buffer.WriteByte(b0);
 
@@ -663,21 +663,21 @@ namespace VelneLia
                         // meaning bytes outside runs and the brackets themselves. Run contents are
                         // skipped by the continue above. Only digits, '.' and a leading '-' before a
                         // digit or '.' build a number, so any other byte ends it.
-                        if (isdigit(Value[i]) != 0) CurrentNumer += (char) Value[i];
-                        else if (Value[i] == 46) CurrentNumer += (char) 46;// '.'
-                        else if (Value[i] == 45 && CurrentNumer == string.Empty && i + 1 < l0 && (isdigit(Value[i + 1]) != 0 || Value[i + 1] == 46)) CurrentNumer += (char) 45;// '-'
+                        if (isdigit(Value[i]) != 0) CurrentNumber += (char) Value[i];
+                        else if (Value[i] == 46) CurrentNumber += (char) 46;// '.'
+                        else if (Value[i] == 45 && CurrentNumber == string.Empty && i + 1 < l0 && (isdigit(Value[i + 1]) != 0 || Value[i + 1] == 46)) CurrentNumber += (char) 45;// '-'
                         else
                         {
-                            if (CurrentNumer != string.Empty)
+                            if (CurrentNumber != string.Empty)
                             {
-                                DC.SetValue(Convert.ToSingle(CurrentNumer, System.Globalization.CultureInfo.InvariantCulture), DC_Index);
-                                DC_Index++;
-                                CurrentNumer = string.Empty;
+                                Operands.SetValue(Convert.ToSingle(CurrentNumber, System.Globalization.CultureInfo.InvariantCulture), OperandIndex);
+                                OperandIndex++;
+                                CurrentNumber = string.Empty;
                             }
 
                             // After six operands the index wraps to 0, so a seventh value
                             // overwrites the first.
-                            if (DC_Index == 6) DC_Index = 0; //полный цикл
+                            if (OperandIndex == 6) OperandIndex = 0; //полный цикл
 
                             if (isalpha(Value[i]) != 0) CurrentOperator += (char) Value[i];
                             else
@@ -689,12 +689,12 @@ namespace VelneLia
                                     // and Y = 700.
                                     if (CurrentOperator == "Tm")
                                     {
-                                        X = (float) DC.GetValue(4);
-                                        Y = (float) DC.GetValue(5);
+                                        X = (float) Operands.GetValue(4);
+                                        Y = (float) Operands.GetValue(5);
                                     }
                                     // Any complete operator resets the operand index, so each
-                                    // operator's operands are counted from DC[0].
-                                    DC_Index = 0;
+                                    // operator's operands are counted from Operands[0].
+                                    OperandIndex = 0;
                                 }
                                 CurrentOperator = string.Empty;
                             }
@@ -702,7 +702,7 @@ namespace VelneLia
                     } //end of cycle
 
                     // Writes out any partial match still open at the end, unchanged.
-                    stack1.WriteTo(Buffer);
+                    OriginalBuffer.WriteTo(Buffer);
                     return Count;
                 }
                 return 0;
