@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Diagnostics
 Public NotInheritable Class AboutBox
 
-    Private Sub AboutBox1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub AboutBox_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '' Set the title of the form.
         Dim applicationTitle As String
 

@@ -1089,11 +1089,11 @@ Public Class TextReplacer
 
     End Sub
 
-    Private Sub ToolStripButton3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartThis.Click
+    Private Sub StartThis_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartThis.Click
         Start()
     End Sub
 
-    Private Sub ToolStripButton4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StopThis.Click
+    Private Sub StopThis_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StopThis.Click
         StopProcess = True
     End Sub
 
@@ -1168,7 +1168,7 @@ Public Class TextReplacer
 
     End Sub
 
-    Private Sub ContextMenuStrip1_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ContextMenuFiles.Opening
+    Private Sub ContextMenuFiles_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ContextMenuFiles.Opening
 
     End Sub
 

@@ -187,20 +187,20 @@ namespace VelneLia
 			string _root_pages = Document.Objects[_i].DictionaryValue.ValueOf("Pages", -1);
 			string[] _pages = GetListOfPages(_root_pages);
 			int _replaces = 0;
-			int _qq = 1;
-			while (_qq <= _pages.Length) {
-				bool _selected = (CustomPages.Length == 0) || (Array.IndexOf<int>(CustomPages, _qq) != -1);
+			int _pagenumber = 1;
+			while (_pagenumber <= _pages.Length) {
+				bool _selected = (CustomPages.Length == 0) || (Array.IndexOf<int>(CustomPages, _pagenumber) != -1);
 				if (_selected) {
-					int _current_replaced = this.ReplaceTextInPage(_pages[_qq - 1], FindWhat, ReplaceWith, AsFullText, Corner, CaseSensitive);
+					int _current_replaced = this.ReplaceTextInPage(_pages[_pagenumber - 1], FindWhat, ReplaceWith, AsFullText, Corner, CaseSensitive);
 					if (_current_replaced > 0) {
-						if (Array.IndexOf<int>(this.ModifiedPages, _qq) == -1) {
+						if (Array.IndexOf<int>(this.ModifiedPages, _pagenumber) == -1) {
 							Array.Resize<int>(ref ModifiedPages, ModifiedPages.Length + 1);
-							this.ModifiedPages[this.ModifiedPages.Length - 1] = _qq;
+							this.ModifiedPages[this.ModifiedPages.Length - 1] = _pagenumber;
 						}
 						_replaces = _current_replaced + _replaces;
 					}
 				}
-				_qq++;
+				_pagenumber++;
 			}
 			return _replaces;
 		}
@@ -578,8 +578,8 @@ namespace VelneLia
 		{
 			string[] res = null;
 			string[] _kids;
-			string[] _rrr;
-			int _t, _tt;
+			string[] _kidpages;
+			int _count, _kidpagescount;
 			string _type;
 			int _kidsindex;
 			
@@ -603,12 +603,12 @@ namespace VelneLia
 						res[res.Length - 1] = _kids[i];
 						break;
 					case "/Pages":
-						_rrr = GetListOfPages(_kids[i], VisitedNodes);
-						_tt = _rrr.Length;
-						if (_tt > 0) {
-							_t = res.Length;
-							Array.Resize<string>(ref res, _tt + _t);
-							Array.ConstrainedCopy(_rrr, 0, res, _t, _rrr.Length);
+						_kidpages = GetListOfPages(_kids[i], VisitedNodes);
+						_kidpagescount = _kidpages.Length;
+						if (_kidpagescount > 0) {
+							_count = res.Length;
+							Array.Resize<string>(ref res, _kidpagescount + _count);
+							Array.ConstrainedCopy(_kidpages, 0, res, _count, _kidpages.Length);
 						}
 						break;
 				}
