@@ -101,17 +101,14 @@ namespace VelneLia
         }
         public byte[] FlateEncode(byte[] Arr)
         {
-            MemoryStream Input = new MemoryStream(Arr);
             MemoryStream output;
             ZOutputStream ZStream;
-            Input.Position = 0;
 
             output = new MemoryStream();
             output.Position = 0;
             ZStream = new ZOutputStream(output, zlibConst.Z_DEFAULT_COMPRESSION);
             ZStream.Write(Arr, 0, Arr.Length);
             ZStream.finish();
-            Input.Close();
             return output.ToArray();
         }
         private void CopyStream(Stream input, Stream output)

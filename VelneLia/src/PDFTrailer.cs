@@ -63,10 +63,6 @@ namespace VelneLia
 					int trailer_index;
 					Dictionary d;
 
-					byte[] b = new byte[7];
-					DataStream.Position = x.xref_end;
-					DataStream.Read(b, 0, 7);
-
 					if(MyTextMisc.CompareEntry(DataStream, "trailer", XREF.xref_end))
 					{
 						this.isClassic = true;
