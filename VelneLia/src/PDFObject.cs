@@ -232,7 +232,7 @@ namespace VelneLia {
             if (end != -1) {
                 length = (end - Index) + 1;
                 buffer = new byte[length];
-                DataStream.Position = (long) Index;
+                DataStream.Position = Index;
                 DataStream.Read(buffer, 0, length);
                 this.Value = Encoding.ASCII.GetString(buffer, 0, length);
                 return length;
